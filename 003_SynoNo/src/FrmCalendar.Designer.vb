@@ -104,6 +104,7 @@ Partial Class FrmCalendar
         'FrmCalendar
         '
         Me.BackColor = System.Drawing.SystemColors.Window
+        Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.MonthCombo)
         Me.Controls.Add(Me.CmYear)
         Me.Menu = Me.MainMen

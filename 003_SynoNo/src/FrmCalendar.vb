@@ -21,7 +21,7 @@ Public Class FrmCalendar
     Public Declare Function WaitForSingleObject Lib "CoreDll.dll" (ByVal Handle As IntPtr, ByVal Wait As Integer) As Integer
     Public Declare Function GetLastError Lib "CoreDll.dll" () As Integer
     Public Declare Function CloseHandle Lib "CoreDll.dll" (ByVal Handle As IntPtr) As Integer
-    Public Class ProcessInfo
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)> Public Class ProcessInfo
         Public hProcess As IntPtr
         Public hThread As IntPtr
         Public ProcessId As Integer
@@ -368,7 +368,7 @@ Public Class FrmCalendar
         End If
         ' MyPath must be set before CheckForAbnormalIntervals and InitCal, which both use the data
         ' file location.
-        MyPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        MyPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
         Me.MonthCombo.Items.Clear()
         For scounter = 1 To 12
@@ -569,7 +569,7 @@ Public Class FrmCalendar
     Private Sub CopyFilesToHomeDir()
         Dim mydir As String = "\Program Files\Girls Best Friend"
         Dim MyAppPath As String = System.IO.Path.GetDirectoryName( _
-            System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+            System.Reflection.Assembly.GetExecutingAssembly().Location)
         ' Nothing to copy when the program already runs from the home folder.
         If MyAppPath = mydir Then
             Exit Sub

@@ -1,4 +1,4 @@
-Imports DateConverter.DateConverter
+Imports Converter.DateConverter
 
 Public Class FrmInfo
 

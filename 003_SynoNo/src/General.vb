@@ -2,7 +2,7 @@ Imports System.IO
 Imports Microsoft
 Imports System.Globalization
 Imports System.Windows.Forms
-Imports DateConverter.DateConverter
+Imports Converter.DateConverter
 Imports OpenNETCF.Win32
 
 Module General
@@ -319,7 +319,7 @@ Module General
 
     Public Sub CopyFilesFromHomeDir()
         Dim homeDir As String = "\Program Files\Girls Best Friend"
-        Dim execDir As String = Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase()
+        Dim execDir As String = Reflection.Assembly.GetExecutingAssembly().Location
         execDir = Path.GetDirectoryName(execDir)
         ' This is an exact string comparison, so nothing is copied when already running from
         ' homeDir.

@@ -63,7 +63,7 @@ Friend Module RegistryModule
       Case REG_SZ
         Dim sValue As String = New String(" "c, lSize + 10)
         lRetVal = RegQueryValueExString(lhKey, szValueName, 0, lType, sValue, lSize)
-        If lRetVal = NO_ERROR Then vValue = sValue Else vValue = ""
+        If lRetVal = NO_ERROR Then vValue = Left(sValue, InStr(sValue & vbNullChar, vbNullChar) - 1) Else vValue = ""
       Case REG_DWORD
         lRetVal = RegQueryValueExInt32(lhKey, szValueName, 0, lType, lValue, lSize)
         If lRetVal = NO_ERROR Then vValue = CStr(lValue) Else vValue = ""

@@ -1,0 +1,139 @@
+Imports System.Reflection
+
+''' <summary>
+''' Drives the programs' windows as a user does. A call that opens a modal window or a menu waits
+''' there; a timer, which that wait keeps running, answers it.
+''' </summary>
+Public Module Ui
+    Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+
+    ''' <summary>"caption: text" of each message box that Run has closed.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    ''' <summary>
+    ''' Runs action. Each window that it opens is handed to answer, when given, until answer
+    ''' returns True; a message box that answer leaves is recorded in Messages and closed with its
+    ''' first button (OK, or Yes).
+    ''' </summary>
+    Public Sub Run(ByVal action As Action, Optional ByVal answer As Func(Of Form, Boolean) = Nothing)
+        Dim known As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim started As Date = Now
+        Dim timer As New Timer()
+        timer.Interval = 20
+        AddHandler timer.Tick, Sub() AnswerForms(known, answer, Now - started > TimeSpan.FromSeconds(30))
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+    End Sub
+
+    Private Sub AnswerForms(ByVal known As List(Of Form), ByVal answer As Func(Of Form, Boolean), ByVal late As Boolean)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If known.Contains(f) OrElse Not f.Visible Then Continue For
+            ' Known while it is answered, since an answer may open another window in turn.
+            known.Add(f)
+            If answer IsNot Nothing AndAlso answer(f) Then Continue For
+            Dim firstButton As Button = f.Controls.OfType(Of Button)().FirstOrDefault()
+            If f.GetType().Name = "MessageBoxForm" And Not firstButton Is Nothing Then
+                Messages.Add(f.Text & ": " & CStr(Member(f, "msgbox_text")))
+                firstButton.PerformClick()
+            ElseIf late Then
+                Messages.Add("unanswered: " & f.Text)
+                f.Close()
+            Else
+                known.Remove(f)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Calls a method that the program calls itself, such as an event handler.</summary>
+    Public Function Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Dim t As Type = target.GetType()
+        Do Until Not t.GetMethod(name, Members) Is Nothing
+            t = t.BaseType
+        Loop
+        Try
+            Return t.GetMethod(name, Members).Invoke(target, args)
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
+
+    ''' <summary>The value of a field or property, whatever its access.</summary>
+    Public Function Member(ByVal target As Object, ByVal name As String) As Object
+        Dim t As Type = target.GetType()
+        Do
+            Dim p As PropertyInfo = t.GetProperty(name, Members)
+            If Not p Is Nothing Then Return p.GetValue(target, Nothing)
+            Dim f As FieldInfo = t.GetField(name, Members)
+            If Not f Is Nothing Then Return f.GetValue(target)
+            t = t.BaseType
+        Loop
+    End Function
+
+    ''' <summary>Shows the month of day through the calendar's year box and month list.</summary>
+    Public Sub ShowMonth(ByVal calendar As Form, ByVal day As Date)
+        CType(Member(calendar, "CmYear"), NumericUpDown).Value = day.Year
+        CType(Member(calendar, "MonthCombo"), ComboBox).SelectedIndex = day.Month - 1
+    End Sub
+
+    ''' <summary>The first day of the month that the calendar's grid shows.</summary>
+    Public Function ShownMonth(ByVal calendar As Form) As Date
+        ' The 16th cell always lies in the shown month.
+        Dim day As Date = CType(Member(Member(calendar, "Cl"), "Squares"), Array).GetValue(15).wDate
+        Return New Date(day.Year, day.Month, 1)
+    End Function
+
+    ''' <summary>Where the grid of the shown month writes the number of day.</summary>
+    Public Function Cell(ByVal calendar As Form, ByVal day As Date) As Point
+        Dim first As Date = ShownMonth(calendar)
+        Dim i As Integer = (day - first.AddDays(-((first.DayOfWeek + 6) Mod 7))).Days
+        Return New Point(40 + 26 * (i Mod 7), 52 + 26 * (i \ 7))
+    End Function
+
+    ''' <summary>
+    ''' The marks that the calendar draws on day, after showing its month: each is told by the
+    ''' colour of its placeholder picture at a point that the day number leaves free.
+    ''' </summary>
+    Public Function Marks(ByVal calendar As Form, ByVal day As Date) As String
+        ShowMonth(calendar, day)
+        Dim c As Point = Cell(calendar, day)
+        Dim grid As Bitmap = Member(Member(calendar, "Cl"), "_RectAll")
+        Dim found As New List(Of String)
+        For Each m As Object() In New Object()() {
+                New Object() {"menstruation", 14, -7, &HD03030}, New Object() {"fertile", 18, -7, &H3060D0},
+                New Object() {"menstruation forecast", -3, 10, &HF090A0}, New Object() {"fertile forecast", -3, 10, &H90C0F0},
+                New Object() {"today", 18, 16, &H30A030}, New Object() {"note", -7, 4, &HE0C000}}
+            If (grid.GetPixel(c.X + m(1), c.Y + m(2)).ToArgb() And &HFFFFFF) = m(3) Then found.Add(m(0))
+        Next
+        Return String.Join(",", found)
+    End Function
+
+    ''' <summary>Clicks day in the calendar's grid; gives the menu that opens, closed again, or Nothing.</summary>
+    Public Function DayMenu(ByVal calendar As Form, ByVal day As Date) As Menu
+        Dim c As Point = Cell(calendar, day)
+        Dim menu As Menu = Nothing
+        Dim timer As New Timer()
+        timer.Interval = 20
+        AddHandler timer.Tick, Sub()
+                                   Dim tracker As Object = Member(calendar, "ActiveTracker")
+                                   If tracker Is Nothing Then Return
+                                   menu = Member(tracker, "TopMenu")
+                                   Invoke(tracker, "Deactivate")
+                               End Sub
+        timer.Start()
+        Try
+            Invoke(calendar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, c.X + 4, c.Y + 4, 0))
+        Finally
+            timer.Dispose()
+        End Try
+        Return menu
+    End Function
+
+    ''' <summary>The item of a menu that has that text.</summary>
+    Public Function Item(ByVal menu As Menu, ByVal text As String) As MenuItem
+        Return menu.MenuItems.Cast(Of MenuItem)().First(Function(i) i.Text = text)
+    End Function
+End Module
