@@ -273,7 +273,8 @@ Public Class FrmCalendar
     Private Sub MenuItemHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemHelp.Click
         Dim proc As Process = New Process
 
-        System.Diagnostics.Process.Start(Application.StartupPath + "\quararen.chm")
+        ' Mono's shell execute hands no document to an opener, so the desktop's opener is started.
+        System.Diagnostics.Process.Start("xdg-open", """" & IO.Path.Combine(Application.StartupPath, "quararen.chm") & """")
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -182,7 +182,7 @@ Partial Public Class FrmInfo
 
         NotesSorted = OrderBy
 
-        If System.IO.File.Exists(Application.StartupPath & "\" & "Notes.txt") Then
+        If System.IO.File.Exists(Application.StartupPath & "\" & "notes.txt") Then
 
             Dim dt As New DataTable
             Dim Col As DataColumn
@@ -197,7 +197,7 @@ Partial Public Class FrmInfo
             Dim Order As String
 
             Dim String1 As System.IO.StreamReader
-            String1 = System.IO.File.OpenText(Application.StartupPath & "\" & "Notes.txt")
+            String1 = System.IO.File.OpenText(Application.StartupPath & "\" & "notes.txt")
             If String1.Peek <> -1 Then String1.ReadLine()  ' legge la prima riga che contiene il nome delle colonne
 
             While String1.Peek <> -1

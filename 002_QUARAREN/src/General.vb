@@ -203,7 +203,7 @@ Module General
             If wText = "<Type here your note>" Then
                 Exit Sub
             Else
-                wText = Replace(wText, vbCrLf, " ")
+                wText = Replace(Replace(wText, vbCrLf, " "), vbLf, " ")
             End If
             If File.Exists(Application.StartupPath + "\notes.txt") Then
                 wProcess = False

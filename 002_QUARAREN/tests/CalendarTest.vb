@@ -16,7 +16,9 @@ Public MustInherit Class CalendarTest
         For Each key As String In New String() {"SOFTWARE\EVRAFEN", "SOFTWARE\BMgT", "SOFTWARE\UI", "SOFTWARE\Orn", "SOFTWARE\Microsoft"}
             Registry.LocalMachine.DeleteSubKeyTree(key, False)
         Next
+        ' The module's state as a new process has it.
         General.MyCurDay = Nothing
+        General.n = 0
         Ui.Messages.Clear()
     End Sub
 

@@ -32,9 +32,12 @@ Public Module Ui
     Private Sub AnswerForms(ByVal known As List(Of Form), ByVal answer As Func(Of Form, Boolean), ByVal late As Boolean)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If known.Contains(f) OrElse Not f.Visible Then Continue For
-            ' Known while it is answered, since an answer may open another window in turn.
+            ' Known while it is answered. A timer does not tick again while it is busy, so a
+            ' window that the answer opens in turn is answered by a timer of its own.
             known.Add(f)
-            If answer IsNot Nothing AndAlso answer(f) Then Continue For
+            Dim taken As Boolean
+            If Not answer Is Nothing Then Run(Sub() taken = answer(f), answer)
+            If taken Then Continue For
             Dim firstButton As Button = f.Controls.OfType(Of Button)().FirstOrDefault()
             If f.GetType().Name = "MessageBoxForm" And Not firstButton Is Nothing Then
                 Messages.Add(f.Text & ": " & CStr(Member(f, "msgbox_text")))
@@ -46,6 +49,33 @@ Public Module Ui
                 known.Remove(f)
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs the program's main form as its start does (Application.Run), on a thread of its own,
+    ''' and calls whenRunning once its message loop runs; the form is closed afterwards if it is
+    ''' still open. For a call that ends the program (Application.Exit).
+    ''' </summary>
+    Public Sub RunProgram(ByVal form As Form, ByVal whenRunning As Action)
+        Dim failure As Exception = Nothing
+        Dim thread As New Threading.Thread(Sub()
+                                               Dim timer As New Timer()
+                                               timer.Interval = 20
+                                               AddHandler timer.Tick, Sub()
+                                                                          timer.Dispose()
+                                                                          Try
+                                                                              whenRunning()
+                                                                          Catch ex As Exception
+                                                                              failure = ex
+                                                                          End Try
+                                                                          If Not form.IsDisposed Then form.Close()
+                                                                      End Sub
+                                               timer.Start()
+                                               Application.Run(form)
+                                           End Sub)
+        thread.Start()
+        thread.Join()
+        If Not failure Is Nothing Then Throw failure
     End Sub
 
     ''' <summary>Calls a method that the program calls itself, such as an event handler.</summary>

@@ -143,14 +143,14 @@ Public Class FrmInfo
         Dim delim As String = "-&nbsp-"
         Dim NotesSORTorder As String
         NotesSorted = OrderBY
-        If IO.File.Exists(MyPath & "\Notes.txt") Then
+        If IO.File.Exists(MyPath & "\notes.txt") Then
             Dim NTable As New DataTable
             Dim DataColumns As DataColumn
             DataColumns = New DataColumn("Dte", Type.GetType("System.DateTime"))
             NTable.Columns.Add(DataColumns)
             DataColumns = New DataColumn("Note", Type.GetType("System.String"))
             NTable.Columns.Add(DataColumns)
-            Dim File As IO.StreamReader = IO.File.OpenText(MyPath & "\Notes.txt")
+            Dim File As IO.StreamReader = IO.File.OpenText(MyPath & "\notes.txt")
             Dim line As String
             ' The check lets an empty notes file produce an empty table.
             If File.Peek <> -1 Then

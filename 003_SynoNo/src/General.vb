@@ -113,7 +113,7 @@ Module General
             If wText = "<Type here your note>" Then Exit Sub
             ' The file holds one note per line, so line breaks inside a note are flattened to
             ' spaces.
-            wText = Replace(wText, vbCrLf, " ")
+            wText = Replace(Replace(wText, vbCrLf, " "), vbLf, " ")
             If File.Exists(MyPath & "\notes.txt") Then
                 open = False
                 Dim rStr As StreamReader = File.OpenText(MyPath & "\notes.txt")
