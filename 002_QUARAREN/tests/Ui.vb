@@ -91,6 +91,16 @@ Public Module Ui
         End Try
     End Function
 
+    ''' <summary>Clicks a control of the program, as the mouse does.</summary>
+    Public Sub Click(ByVal control As Control)
+        Invoke(control, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>The text of each row of a list, its columns parted by spaces.</summary>
+    Public Function Rows(ByVal list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToArray()
+    End Function
+
     ''' <summary>The value of a field or property, whatever its access.</summary>
     Public Function Member(ByVal target As Object, ByVal name As String) As Object
         Dim t As Type = target.GetType()
@@ -145,19 +155,26 @@ Public Module Ui
     Public Function DayMenu(ByVal calendar As Form, ByVal day As Date) As Menu
         Dim c As Point = Cell(calendar, day)
         Dim menu As Menu = Nothing
-        Dim timer As New Timer()
-        timer.Interval = 20
-        AddHandler timer.Tick, Sub()
-                                   Dim tracker As Object = Member(calendar, "ActiveTracker")
-                                   If tracker Is Nothing Then Return
-                                   menu = Member(tracker, "TopMenu")
-                                   Invoke(tracker, "Deactivate")
-                               End Sub
-        timer.Start()
+        ' The menu's own message loop runs no timer, so a thread of its own waits for the menu and
+        ' has the calendar's thread close it.
+        Dim done As Boolean
+        Dim watcher As New Threading.Thread(Sub()
+                                                Do Until done Or Not Member(calendar, "ActiveTracker") Is Nothing
+                                                    Threading.Thread.Sleep(20)
+                                                Loop
+                                                If done Then Return
+                                                calendar.BeginInvoke(New MethodInvoker(Sub()
+                                                                                           Dim tracker As Object = Member(calendar, "ActiveTracker")
+                                                                                           menu = Member(tracker, "TopMenu")
+                                                                                           Invoke(tracker, "Deactivate")
+                                                                                       End Sub))
+                                            End Sub)
+        watcher.Start()
         Try
             Invoke(calendar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, c.X + 4, c.Y + 4, 0))
         Finally
-            timer.Dispose()
+            done = True
+            watcher.Join()
         End Try
         Return menu
     End Function
