@@ -30,8 +30,10 @@ Public Module Ui
     End Sub
 
     Private Sub AnswerForms(ByVal known As List(Of Form), ByVal answer As Func(Of Form, Boolean), ByVal late As Boolean)
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If known.Contains(f) OrElse Not f.Visible Then Continue For
+        Dim shown As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible And Not known.Contains(f)).ToList()
+        ' Message boxes go first: the window under one may not have finished loading.
+        If shown.Exists(Function(f) f.GetType().Name = "MessageBoxForm") Then shown.RemoveAll(Function(f) f.GetType().Name <> "MessageBoxForm")
+        For Each f As Form In shown
             ' Known while it is answered. A timer does not tick again while it is busy, so a
             ' window that the answer opens in turn is answered by a timer of its own.
             known.Add(f)

@@ -452,9 +452,9 @@ Public Class FrmCalendar
                 ' The calendar is 240 pixels wide, so a menu opened near the right edge is moved
                 ' 30 pixels left to stay on screen.
                 If e.X <= 200 Then
-                    mContextMenu.Show(New Control, New Point(e.X, e.Y + 5))
+                    mContextMenu.Show(Me, New Point(e.X, e.Y + 5))
                 Else
-                    mContextMenu.Show(New Control, New Point(e.X - 30, e.Y + 5))
+                    mContextMenu.Show(Me, New Point(e.X - 30, e.Y + 5))
 
                 End If
             End If

@@ -19,7 +19,9 @@ Public MustInherit Class CalendarTest
         If Directory.Exists(store) Then Directory.Delete(store, True)
         If Directory.Exists(HomeDir) And Not Directory.Exists(SavedHome) Then Directory.Move(HomeDir, SavedHome)
         Directory.CreateDirectory(HomeDir)
+        ' The module's state as a new process has it.
         MyCurDay = Nothing
+        n = 0
         Ui.Messages.Clear()
     End Sub
 
@@ -41,6 +43,17 @@ Public MustInherit Class CalendarTest
     ''' <summary>Brings the calendar to the front, as switching to its window does.</summary>
     Protected Sub Activate(Optional ByVal answer As Func(Of Form, Boolean) = Nothing)
         Ui.Run(Sub() Ui.Invoke(Calendar, "OnActivated", EventArgs.Empty), answer)
+    End Sub
+
+    ''' <summary>Opens Tools > Settings, makes the changes and closes it, which saves them.</summary>
+    Protected Sub SaveSettings(ByVal changes As Action(Of FrmOptions))
+        Ui.Run(Sub() Calendar.MenuItemOptions.PerformClick(),
+               Function(f)
+                   If Not TypeOf f Is FrmOptions Then Return False
+                   changes(f)
+                   f.Close()
+                   Return True
+               End Function)
     End Sub
 
     Protected Function Setting(ByVal name As String) As String
