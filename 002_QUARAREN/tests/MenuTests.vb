@@ -16,34 +16,16 @@ Public Class MenuTests
                        f.Close()
                        Return True
                    End Function)
-            Dim colours As New HashSet(Of Integer)
-            For x As Integer = 0 To 237
-                For y As Integer = 0 To 267
-                    colours.Add(drawn.GetPixel(x, y).ToArgb() And &HFFFFFF)
-                Next
-            Next
             ' Menstruation, fertile, today, and the two forecasts.
-            Assert.Subset(colours, New HashSet(Of Integer)({&HD03030, &H3060D0, &H30A030, &HF090A0, &H90C0F0}))
+            Assert.Subset(Colours(drawn), New HashSet(Of Integer)({&HD03030, &H3060D0, &H30A030, &HF090A0, &H90C0F0}))
         Next
     End Sub
 
     <Fact>
     Public Sub UserGuideOpensQuararenChmBesideTheProgram()
-        Dim opener As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(opener)
-        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" > """ & opener & "/opened""" & vbLf)
-        Process.Start("chmod", "+x """ & opener & "/xdg-open""").WaitForExit()
-        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", opener & ":" & searchPath)
-        Try
-            Start()
-            Calendar.MenuItemHelp.PerformClick()
-            WaitFor(Function() File.Exists(opener & "/opened"))
-        Finally
-            Environment.SetEnvironmentVariable("PATH", searchPath)
-        End Try
+        Start()
+        Dim guide As String = Started("xdg-open", Sub() Calendar.MenuItemHelp.PerformClick())
 
-        Dim guide As String = File.ReadAllText(opener & "/opened").Trim()
         Assert.Equal(DataFile("quararen.chm"), guide)
         Assert.True(File.Exists(guide))
     End Sub

@@ -80,6 +80,41 @@ Public Module Ui
         If Not failure Is Nothing Then Throw failure
     End Sub
 
+    ''' <summary>
+    ''' Runs action with a program of that name first on the search path, one that records its
+    ''' arguments; gives them, once it has run (Nothing after 20 seconds without).
+    ''' </summary>
+    Public Function Started(ByVal program As String, ByVal action As Action) As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Dim record As String = IO.Path.Combine(folder, "arguments")
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(IO.Path.Combine(folder, program), "#!/bin/sh" & vbLf & "echo ""$@"" > """ & record & """" & vbLf)
+        Process.Start("chmod", "+x """ & IO.Path.Combine(folder, program) & """").WaitForExit()
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", folder & ":" & searchPath)
+        Try
+            action()
+            Dim until As Date = Now.AddSeconds(20)
+            Do Until IO.File.Exists(record) Or Now > until
+                Threading.Thread.Sleep(100)
+            Loop
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+        End Try
+        If Not IO.File.Exists(record) Then Return Nothing
+        Return IO.File.ReadAllText(record).Trim()
+    End Function
+
+    ''' <summary>The colours of a picture, without alpha.</summary>
+    Public Function Colours(ByVal picture As Bitmap) As HashSet(Of Integer)
+        Colours = New HashSet(Of Integer)
+        For x As Integer = 0 To picture.Width - 1
+            For y As Integer = 0 To picture.Height - 1
+                Colours.Add(picture.GetPixel(x, y).ToArgb() And &HFFFFFF)
+            Next
+        Next
+    End Function
+
     ''' <summary>Calls a method that the program calls itself, such as an event handler.</summary>
     Public Function Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Dim t As Type = target.GetType()

@@ -122,13 +122,7 @@ Public Class MenuTests
                        f.Close()
                        Return True
                    End Function)
-            Dim colours As New HashSet(Of Integer)
-            For x As Integer = 0 To 239
-                For y As Integer = 0 To 267
-                    colours.Add(drawn.GetPixel(x, y).ToArgb() And &HFFFFFF)
-                Next
-            Next
-            Assert.Subset(colours, New HashSet(Of Integer)({&HD03030, &H3060D0, &H30A030, &HF090A0, &H90C0F0}))
+            Assert.Subset(Colours(drawn), New HashSet(Of Integer)({&HD03030, &H3060D0, &H30A030, &HF090A0, &H90C0F0}))
         Next
     End Sub
 
@@ -137,21 +131,7 @@ Public Class MenuTests
         Start()
         Calendar.MenuItemHelp.PerformClick()
 
-        Dim viewer As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(viewer)
-        File.WriteAllText(Path.Combine(viewer, "peghelp.exe"), "#!/bin/sh" & vbLf & "echo ""$@"" > """ & viewer & "/opened""" & vbLf)
-        Process.Start("chmod", "+x """ & viewer & "/peghelp.exe""").WaitForExit()
-        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", viewer & ":" & searchPath)
-        Try
-            Calendar.MenuItemHelp.PerformClick()
-            Dim until As Date = Now.AddSeconds(20)
-            Do Until File.Exists(viewer & "/opened") Or Now > until
-                Threading.Thread.Sleep(100)
-            Loop
-        Finally
-            Environment.SetEnvironmentVariable("PATH", searchPath)
-        End Try
-        Assert.Equal("\Windows\quararen.htm#Main_Contents", File.ReadAllText(viewer & "/opened").Trim())
+        Dim opened As String = Started("peghelp.exe", Sub() Calendar.MenuItemHelp.PerformClick())
+        Assert.Equal("\Windows\quararen.htm#Main_Contents", opened)
     End Sub
 End Class
