@@ -1,7 +1,8 @@
 #!/bin/bash
 # Builds everything, then runs each part's tests under Mono with xunit's console runner, under
-# Xvfb. Each test folder runs from a temporary copy, since the programs keep their data beside
-# themselves, with temporary registries. The last line is "N passed, N failed".
+# Xvfb, each run stopped after 20 minutes. Each test folder runs from a temporary copy, since the
+# programs keep their data beside themselves, with temporary registries. The last line is
+# "N passed, N failed".
 cd "$(dirname "$0")" || exit 1
 dotnet build QUARAREN.slnx -nologo -v q -clp:ErrorsOnly\;NoSummary || exit 1
 work=$(mktemp -d)
@@ -11,7 +12,7 @@ for part in 001_Converter/tests/bin/Debug/net48/Converter 002_QUARAREN/tests/bin
     name=$(basename "$part")
     cp -r "$(dirname "$part")" "$work/$name"
     MONO_IOMAP=all MONO_REGISTRY_PATH="$work/$name.registry" COREDLL_REGISTRY="$work/$name.coredll" \
-        xvfb-run -a mono "$work/$name/xunit.console.exe" "$work/$name/$name.Tests.dll" -noshadow -parallel none \
+        timeout 1200 xvfb-run -a mono "$work/$name/xunit.console.exe" "$work/$name/$name.Tests.dll" -noshadow -parallel none \
         2>&1 | tee "$work/$name.log"
     summary=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" "$work/$name.log" | tail -1)
     if [ -z "$summary" ]; then

@@ -40,6 +40,14 @@ Public Class SettingsTests
                    Return True
                End Function)
         Assert.Equal("30 24 40 13 6 2 1 False", shown)
+
+        ' The next start reads the look back from the registry.
+        Calendar.Dispose()
+        General.BackGroundColor = General.BackgroundType.Blue
+        General.IconsSet = General.IconsSetType.Classic
+        General.wFont = FontStyle.Bold
+        Start()
+        Assert.Equal({General.BackgroundType.Green, General.IconsSetType.Careful, FontStyle.Regular}, New Object() {General.BackGroundColor, General.IconsSet, General.wFont})
     End Sub
 
     <Fact>
