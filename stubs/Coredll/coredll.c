@@ -68,13 +68,18 @@ static char *key_folder(int hkey)
     return folder;
 }
 
-/* folder/name, with the '\' between key names made '/' and the names in lower case. */
-static char *child_path(const char *folder, const char *name)
+/* The folder of the key hkey, then '/' and name, with the '\' between key names made '/' and
+   the names in lower case; to be freed. NULL for a handle that is neither a root nor open. */
+static char *key_path(int hkey, const char *name)
 {
-    size_t len = strlen(folder);
-    char *path = malloc(len + (name ? strlen(name) : 0) + 2);
-    char *p = path + len;
+    char *folder = key_folder(hkey), *path, *p;
+    size_t len;
+    if (folder == NULL) return NULL;
+    len = strlen(folder);
+    path = malloc(len + (name ? strlen(name) : 0) + 2);
+    p = path + len;
     memcpy(path, folder, len);
+    free(folder);
     *p++ = '/';
     for (; name && *name; name++) *p++ = *name == '\\' ? '/' : (char)tolower((unsigned char)*name);
     *p = '\0';
@@ -111,11 +116,9 @@ static int open_handle(char *path)
 static int open_key(int hkey, const char *sub_key, int create, int *result)
 {
     struct stat st;
-    char *folder = key_folder(hkey), *path;
+    char *path = key_path(hkey, sub_key);
     *result = 0;
-    if (folder == NULL) return ERROR_INVALID_HANDLE;
-    path = child_path(folder, sub_key);
-    free(folder);
+    if (path == NULL) return ERROR_INVALID_HANDLE;
     if (create ? !make_folders(path) : stat(path, &st) != 0 || !S_ISDIR(st.st_mode)) {
         free(path);
         return create ? ERROR_ACCESS_DENIED : ERROR_FILE_NOT_FOUND;
@@ -139,12 +142,10 @@ int RegOpenKeyExW(int hkey, const char *sub_key, int options, int sam, int *resu
    enough, the text and its NUL. */
 int RegQueryValueExW(int hkey, const char *name, int reserved, int *type, char *data, int *size)
 {
-    char *folder = key_folder(hkey), *path;
+    char *path = key_path(hkey, name);
     FILE *file;
     long len;
-    if (folder == NULL) return ERROR_INVALID_HANDLE;
-    path = child_path(folder, name);
-    free(folder);
+    if (path == NULL) return ERROR_INVALID_HANDLE;
     file = fopen(path, "rb");
     free(path);
     if (file == NULL) return ERROR_FILE_NOT_FOUND;
@@ -168,15 +169,13 @@ int RegQueryValueExW(int hkey, const char *name, int reserved, int *type, char *
 /* Stores a REG_SZ value: the text up to its NUL. */
 int RegSetValueExW(int hkey, const char *name, int reserved, int type, const char *data, int size)
 {
-    char *folder = key_folder(hkey), *path;
+    char *path = key_path(hkey, name);
     FILE *file;
-    if (folder == NULL) return ERROR_INVALID_HANDLE;
+    if (path == NULL) return ERROR_INVALID_HANDLE;
     if (type != REG_SZ || data == NULL) {
-        free(folder);
+        free(path);
         return ERROR_INVALID_PARAMETER;
     }
-    path = child_path(folder, name);
-    free(folder);
     file = fopen(path, "wb");
     free(path);
     if (file == NULL) return ERROR_ACCESS_DENIED;
