@@ -288,6 +288,7 @@ Public Class FrmCalendar
             Cl.GoToMonth(Convert.ToInt32(CmYear.Value), MonthCombo.SelectedIndex + 1)
             Cl.Refresh(CreateGraphics)
         End If
+        If mForm.NotesChanged Then CopyFilesFromHomeDir()
 
     End Sub
 

@@ -181,8 +181,10 @@ Module General
             Try
                 reg = OpenNETCF.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\EVRAFEN\QUARAREN", False)
                 MaxCycle = CInt(reg.GetValue("MaxCycle"))
+                If MaxCycle = 0 Then MaxCycle = 37
             Catch ex As Exception
-                ' If the registry key cannot be opened or read, the limit falls back to 37 days.
+                ' If the registry key cannot be opened or read, or holds no MaxCycle, the limit falls
+                ' back to 37 days.
                 MaxCycle = CInt("37")
             End Try
             ' Both files are converted to the fixed format first, so DBtoLocale can parse them

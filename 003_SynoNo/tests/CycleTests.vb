@@ -52,8 +52,6 @@ Public Class CycleTests
     Public Sub ClearIsOnlyOnAStoredStartWarnsAgainAndTheLastOneDeletesDataTxt()
         Dim starts() As Date = {Today.AddDays(-80), Today.AddDays(-50), Today.AddDays(-20)}
         WriteData(starts)
-        ' The longest cycle as Settings or the desktop's regsync.txt leave it.
-        OpenNETCF.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\EVRAFEN\QUARAREN").SetValue("MaxCycle", "37")
         Start()
         ShowMonth(Calendar, starts(1).AddDays(1))
         Assert.False(Item(DayMenu(Calendar, starts(1).AddDays(1)), "Clear cycle").Enabled)

@@ -30,7 +30,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub TablesListCyclesAndNotesSortByAColumnAndShowTheClickedCycle()
+    Public Sub TablesListCyclesAndNotesSortByAColumnAndShowTheClickedCycleAndCopyAnEditedNoteHome()
         Dim starts() As Date = {New Date(2024, 1, 10), New Date(2024, 2, 7), New Date(2024, 3, 10)}
         WriteData(starts)
         File.WriteAllLines(DataFile("notes.txt"), {FormatAttribute, "1/10/2024-&nbsp-a note longer than twenty characters", "3/10/2024-&nbsp-short"})
@@ -38,10 +38,17 @@ Public Class MenuTests
         Dim cycles(), sorted(), notes() As String
         Ui.Run(Sub() Calendar.MenuItem4.PerformClick(),
                Function(f)
+                   If TypeOf f Is FrmNote Then
+                       CType(f, FrmNote).NoteTxt.Text &= " (edited)"
+                       Ui.Click(CType(f, FrmNote).BtnClose)
+                       Return True
+                   End If
                    Dim info As FrmInfo = TryCast(f, FrmInfo)
                    If info Is Nothing Then Return False
                    cycles = Rows(info.LVcyc)
                    notes = Rows(info.LVnotes)
+                   info.LVnotes.Items(1).Focused = True
+                   Ui.Invoke(info.LVnotes, "OnItemActivate", EventArgs.Empty)
                    Ui.Invoke(info.LVcyc, "OnColumnClick", New ColumnClickEventArgs(1))
                    sorted = Rows(info.LVcyc)
                    info.LVcyc.Items(2).Focused = True
@@ -53,10 +60,13 @@ Public Class MenuTests
         Assert.Equal({CStr(starts(0)) & " a note longer than t...", CStr(starts(2)) & " short..."}, notes)
         Assert.Equal({CStr(starts(2)) & " 0", CStr(starts(0)) & " 28", CStr(starts(1)) & " 32"}, sorted)
         Assert.Equal(New Date(2024, 2, 1), ShownMonth(Calendar))
+        Assert.Equal("3/10/2024-&nbsp-short (edited)", File.ReadAllLines(HomeDir & "\notes.txt")(2))
     End Sub
 
     <Fact>
     Public Sub SettingsAreSavedCopiedHomeAndReadBackByTheNextStart()
+        ' A 38-day cycle: longer than the 37 days used while no MaxCycle is stored.
+        WriteData(New Date(2024, 1, 1), New Date(2024, 2, 8))
         Start()
         SaveSettings(Sub(o)
                          o.NumAverage.Text = "30"
@@ -74,11 +84,14 @@ Public Class MenuTests
         Assert.Equal(&HC8F0C8, CType(Ui.Member(Ui.Member(Calendar, "Cl"), "_RectAll"), Bitmap).GetPixel(236, 150).ToArgb() And &HFFFFFF)
 
         Calendar.Dispose()
+        Assert.Equal(2, Ui.Messages.Count)
+        Ui.Messages.Clear()
         BackGroundColor = BackgroundType.Blue
         IconsSet = IconsSetType.Classic
         wFont = FontStyle.Bold
         Start()
         Assert.Equal({BackgroundType.Green, IconsSetType.Careful, FontStyle.Regular}, New Object() {BackGroundColor, IconsSet, wFont})
+        Assert.Empty(Ui.Messages)
     End Sub
 
     <Fact>
