@@ -49,7 +49,9 @@ Public Class ClassCalendar
     Private DaysBefNextCycle As Integer
 
     Public Sub New(ByVal wWidth As Integer, ByVal wHeight As Integer, ByVal wTop As Integer, ByVal wLeft As Integer)
-        _RectAll = New Bitmap(wWidth, wHeight)
+        ' The calendar is drawn at Left, Top on this bitmap, in the form's own coordinates, the
+        ' ones ClickDate compares with; Refresh copies it to the form's corner.
+        _RectAll = New Bitmap(wLeft + wWidth, wTop + wHeight)
         Height = wHeight : Width = wWidth : Left = wLeft : Top = wTop
     End Sub
 
@@ -268,8 +270,9 @@ Public Class ClassCalendar
             ' start date at index n.
             Array.Sort(MyLoadDate)
             LastCycleDate = General.MyLoadDate(n)
-            General.NoFile = False
-        Else : General.NoFile = True
+            ' A file that holds only its header has no start to count from.
+            General.NoFile = (n = 0)
+        Else : General.NoFile = True : n = 0
         End If
         If n > 1 Then
             AverageCycle = Center / (n - 1)
@@ -378,9 +381,11 @@ Public Class ClassCalendar
 
     Public Sub Refresh(ByVal wGraphics As Graphics)
         ' Drawing errors are shown to the user rather than raised to the caller.
-        Try : wGraphics.DrawImage(_RectAll, Left, Top)
+        Try : wGraphics.DrawImage(_RectAll, 0, 0)
         Catch ex As Exception : MessageBox.Show("Refresh - " & ex.Message)
         End Try
+        ' Each caller hands over a Graphics of its own, from CreateGraphics.
+        wGraphics.Dispose()
     End Sub
 
     Private Function DetermineMousePosition(ByVal xPoint As Integer, ByVal yPoint As Integer) As Integer
@@ -443,7 +448,7 @@ Public Class ClassCalendar
             ' property always uses the current files and registry values.
             ReadingDS()
             If IO.File.Exists(Application.StartupPath & "\Data.txt") Then
-                Dim wcDate() As Date
+                Dim wcDate(-1) As Date
                 Dim sr As IO.StreamReader = IO.File.OpenText(Application.StartupPath & "\Data.txt")
                 sr.ReadLine()
                 Dim wc As Integer

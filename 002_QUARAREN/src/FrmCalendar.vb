@@ -88,6 +88,8 @@ Public Class FrmCalendar
             i = i + 1
         Loop
         sr.Close()
+        ' A file that holds only its header has no start yet, as with no file.
+        If i = 0 Then Return True
         ' Sorted so that data(0) is the earliest start and the upper bound is the latest.
         Array.Sort(data) 'сортировка массива
         ' The date may precede the earliest stored start by MinCycle to MaxCycle days. With Min 22
@@ -120,7 +122,7 @@ Public Class FrmCalendar
         ' Without a data file there is nothing to clear.
         If Not File.Exists(Application.StartupPath + "\Data.txt") Then Return False
 
-        Dim data() As Date
+        Dim data(-1) As Date
         Dim i As Integer
 
         Dim sr As StreamReader = File.OpenText(Application.StartupPath + "\Data.txt")
@@ -529,6 +531,7 @@ Public Class FrmCalendar
         MainKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows CE Services\AutoStartOnConnect", False)
         ' Auto-start on device connect is registered only where the ActiveSync key exists.
         If IsNothing(MainKey) Then Exit Sub
+        MainKey.Close()
         Dim rapi As OpenNETCF.Desktop.Communication.RAPI = New OpenNETCF.Desktop.Communication.RAPI
         Dim keyvalue As String
 

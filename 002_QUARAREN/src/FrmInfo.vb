@@ -52,7 +52,7 @@ Partial Public Class FrmInfo
     Private Sub Populate_LVcyc(ByVal OrderBY As OrderCycles)
         Dim CurrentCulture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
 
-        Dim DataArr() As DateTime
+        Dim DataArr(-1) As DateTime
         Dim Duration As Integer
         Dim Cycle As DateTime
 

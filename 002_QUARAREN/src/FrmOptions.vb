@@ -112,6 +112,8 @@ Public Class FrmOptions
       AVG = NumAverage.Text
       OVL = NumOvulation.Text
       MEN = NumMenstruation.Text
+      ' Set again only once every check has passed.
+      myDataIsSaved = False
       Try
          ' Each failed check exits before the file and registry writes, so nothing is stored and
          ' the close is cancelled.
@@ -151,6 +153,8 @@ Public Class FrmOptions
 
       Catch Ex As Exception
          MessageBox.Show(Ex.Message)
+         ' An average that is not a number fails its range check here, before the flag is set.
+         If Not myDataIsSaved Then Exit Sub
       End Try
 
       ' Runs even when the file write above failed, since that error is caught and reported.
@@ -165,6 +169,9 @@ Public Class FrmOptions
          MainKey.Close()
       Catch ex As Exception
          MsgBox(ex.Message)
+         ' Writing the machine-wide key is denied, as it is to a user without administrator
+         ' rights; the writes below go to the same key.
+         Exit Sub
       End Try
 
       Dim selectedItem As ListItem = CType(CmbBack.SelectedItem, ListItem)

@@ -36,6 +36,7 @@ Module General
             Try
                 CycleReg = Registry.LocalMachine.OpenSubKey("SOFTWARE\EVRAFEN\QUARAREN", False)
                 MaxCycle = CInt(CycleReg.GetValue("MaxCycle"))
+                CycleReg.Close()
             Catch exp As Exception
                 MaxCycle = CInt("37")
             End Try
@@ -62,7 +63,7 @@ Module General
     Public Sub NormalizeNotes(ByVal fileName As String)
         If Not File.Exists(fileName) Then Exit Sub
 
-        Dim sArray() As String, i As Integer, dummy As String
+        Dim sArray(-1) As String, i As Integer, dummy As String
         Dim ArchiveFormatted As StreamReader = File.OpenText(fileName)
         If ArchiveFormatted.ReadLine = FormatAttribute Then
             ArchiveFormatted.Close()
@@ -98,7 +99,7 @@ Module General
     End Sub
 
     Public Sub NormalizeDates(ByVal fileName As String)
-        Dim sArray() As String, i As Integer, dummy As String
+        Dim sArray(-1) As String, i As Integer, dummy As String
         Dim ArchiveFormatted As StreamReader = File.OpenText(fileName)
         If ArchiveFormatted.ReadLine = FormatAttribute Then
             ArchiveFormatted.Close()
@@ -190,6 +191,7 @@ Module General
             MyFront.LblDate.Text = wDate.ToShortDateString
             MyFront.ShowDialog()
             iText = MyFront.NoteTxt.Text
+            MyFront.Dispose()
         End Sub
 
         Public Sub WriteTextNote(ByVal wText As String, ByVal wDate As Date)
@@ -211,7 +213,7 @@ Module General
                 ReDim Arry(0)
                 If archive.Peek <> -1 Then
                     archive.ReadLine()
-                Else : GoTo terminare
+                Else : wProcess = True : GoTo terminare ' An empty file still needs its header.
                 End If
 
                 Do While archive.Peek <> -1

@@ -55,6 +55,7 @@ Public Class SettingsTests
         Start()
         Dim stayedOpen As New List(Of Boolean)
         Dim reset As String = Nothing
+        Dim savedAnyway As Object = Nothing
         Ui.Run(Sub() Calendar.MenuItemOptions.PerformClick(),
                Function(f)
                    Dim o As FrmOptions = TryCast(f, FrmOptions)
@@ -65,6 +66,9 @@ Public Class SettingsTests
                        o.Close()
                        stayedOpen.Add(o.Visible)
                    Next
+                   o.NumAverage.Controls.OfType(Of TextBox)().Single().Text = "2-8"
+                   o.Close()
+                   savedAnyway = Setting("MinCycle")
                    o.NumAverage.Text = "36"
                    o.Close()
                    stayedOpen.Add(o.Visible)
@@ -77,11 +81,41 @@ Public Class SettingsTests
                End Function)
 
         Assert.Equal({True, True, True, True}, stayedOpen)
-        Assert.Equal(5, Ui.Messages.Count)
+        Assert.Equal(6, Ui.Messages.Count)
         Assert.Contains("The average cycle can't contain an empty value.", Ui.Messages(0))
-        Assert.Contains("The average cycle value be between the max and the min values.", Ui.Messages(3))
+        Assert.Contains("2-8", Ui.Messages(3))
+        Assert.Null(savedAnyway)
+        Assert.Contains("The average cycle value be between the max and the min values.", Ui.Messages(4))
         Assert.Equal("28 22 35 14 5", reset)
         Assert.Equal("22", Setting("MinCycle"))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsThatTheRegistryRefusesAreReportedOnceAndTheDialogCloses()
+        Start()
+        ' A file where the settings key would be: writing the key is refused, as it is to a user
+        ' without administrator rights.
+        Dim blocked As String = Path.Combine(Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH"), "LocalMachine", "software", "evrafen")
+        Directory.CreateDirectory(Path.GetDirectoryName(blocked))
+        File.WriteAllText(blocked, "")
+        Dim closed As Boolean
+        Try
+            Ui.Run(Sub() Calendar.MenuItemOptions.PerformClick(),
+                   Function(f)
+                       Dim o As FrmOptions = TryCast(f, FrmOptions)
+                       If o Is Nothing Then Return False
+                       o.NumAverage.Text = "30"
+                       o.Close()
+                       closed = Not o.Visible
+                       Return True
+                   End Function)
+        Finally
+            File.Delete(blocked)
+        End Try
+
+        Assert.True(closed)
+        Assert.Equal({"30"}, File.ReadAllLines(DataFile("AC.txt")))
+        Assert.Single(Ui.Messages)
     End Sub
 
     <Fact>

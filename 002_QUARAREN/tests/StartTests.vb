@@ -44,6 +44,33 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ADataTxtHoldingOnlyItsHeaderAndAnEmptyNotesTxtStartWithNoCycleToCountFromAndNoCycleListed()
+        File.WriteAllLines(DataFile("Data.txt"), {General.FormatAttribute})
+        File.WriteAllText(DataFile("notes.txt"), "")
+        Start()
+
+        Dim cl As ClassCalendar = Ui.Member(Calendar, "Cl")
+        Assert.Equal(0, cl.CycleDay)
+        Assert.Equal("You are not fertile today", cl.TodayDayType)
+        Assert.Empty(Enumerable.Range(0, 28).Select(Function(d) Marks(Calendar, Today.AddDays(d))).Where(Function(m) m.Contains("forecast")))
+        ShowMonth(Calendar, Today)
+        Dim menu As Menu = DayMenu(Calendar, Today)
+        Assert.True(Item(menu, "Cycle start date").Enabled)
+        Assert.False(Item(menu, "Clear cycle").Enabled)
+        Dim cycles() As String = Nothing
+        Ui.Run(Sub() Calendar.MenuItem4.PerformClick(),
+               Function(f)
+                   Dim info As FrmInfo = TryCast(f, FrmInfo)
+                   If info Is Nothing Then Return False
+                   cycles = Rows(info.LVcyc)
+                   info.Close()
+                   Return True
+               End Function)
+        Assert.Empty(cycles)
+        Assert.Equal({General.FormatAttribute}, File.ReadAllLines(DataFile("notes.txt")))
+    End Sub
+
+    <Fact>
     Public Sub FirstActivationRecordsTheTrialStartAndShowsTheSharewareMessage()
         Start()
         Activate()

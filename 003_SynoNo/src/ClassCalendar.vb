@@ -54,9 +54,9 @@ Public Class ClassCalendar
 #End Region
 #Region "Constructors"
 	Public Sub New(ByVal wWidth As Integer, ByVal wHeight As Integer, ByVal wTop As Integer, ByVal wLeft As Integer)
-		' This off-screen bitmap holds the whole calendar. Refresh copies it to the screen at
-		' Left, Top.
-		_RectAll = New Bitmap(wWidth, wHeight)
+		' This off-screen bitmap holds the whole calendar, drawn at Left, Top in the form's own
+		' coordinates, the ones ClickDate compares with. Refresh copies it to the form's corner.
+		_RectAll = New Bitmap(wLeft + wWidth, wTop + wHeight)
 		Me.Height = wHeight
 		Me.Width = wWidth
         Me.Left = wLeft
@@ -336,9 +336,11 @@ Public Class ClassCalendar
             wStream.Close()
             Array.Sort(MyLoadDate)
             LastCycleDate = MyLoadDate(n)
-            NoFile = False
+            ' A file that holds only its header has no start to count from.
+            NoFile = (n = 0)
         Else
             NoFile = True
+            n = 0
         End If
         ' Fewer than two records give no gap to average, so the saved AC.txt value is used, or 28
         ' when that file is absent.
@@ -473,10 +475,12 @@ Public Class ClassCalendar
     End Sub
 	Public Sub Refresh(ByVal wGraphics As Graphics)
 		Try
-			wGraphics.DrawImage(_RectAll, Left, Top)
+			wGraphics.DrawImage(_RectAll, 0, 0)
 		Catch ex As Exception
 			MessageBox.Show("Refresh - " & ex.Message)
 		End Try
+		' Each caller hands over a Graphics of its own, from CreateGraphics.
+		wGraphics.Dispose()
 	End Sub
     Private Function DetermineMousePosition(ByVal xPoint As Integer, ByVal yPoint As Integer) As Integer
         Dim I As Integer
@@ -538,7 +542,7 @@ Public Class ClassCalendar
         Get
             Dim J As Integer
             Dim wResult As String
-            Dim T() As Date
+            Dim T(-1) As Date
             Dim q As Integer
 			Dim wDialect As System.Globalization.CultureInfo
 			Dim wStream As System.IO.StreamReader

@@ -124,6 +124,8 @@ Public Class FrmCalendar
             wCountData = wCountData + 1
         End While
         wIncount.Close()
+        ' A file that holds only its header has no start yet, as with no file.
+        If wCountData = 0 Then Return True
         ' The range checks below rely on mDates(0) being the earliest and the last element being
         ' the latest start.
         Array.Sort(mDates)
@@ -163,7 +165,7 @@ Public Class FrmCalendar
             Return False
         End If
 
-        Dim mDates() As Date
+        Dim mDates(-1) As Date
 
         Dim wIncount As IO.StreamReader
         wIncount = IO.File.OpenText(MyPath & "\Data.txt")

@@ -57,7 +57,7 @@ Public Class FrmInfo
             Dim File As IO.StreamReader = IO.File.OpenText(MyPath & "\Data.txt")
             Dim I As Integer
             Dim radek As Integer
-            Dim vCycles() As Date
+            Dim vCycles(-1) As Date
             Dim CyDuration As Integer
             ' The first line of the file is skipped and never read as a date.
             File.ReadLine()

@@ -25,8 +25,8 @@ Public Class FrmOptions
 
         'Set the data to saved status when forms is loaded
         myDataIsSaved = False
-        ' FrmOptions_Cancel refuses to close only while this flag is False. The validation
-        ' branches in FrmOptions_Closing set it to False when they reject the input.
+        ' FrmOptions_Cancel refuses to close only while this flag is False. FrmOptions_Closing
+        ' leaves it False when its checks reject the input.
         myDataIsSaved = True
     End Sub
 
@@ -130,6 +130,8 @@ Public Class FrmOptions
         'Menstruation Days
         Menstr = NumMenstruation.Text
 
+        ' Set again only once every check has passed.
+        myDataIsSaved = False
         Try
             If AC = "" Then
                 MessageBox.Show("The average cycle can't contain an empty value.", "Girl's best friend", _
@@ -181,6 +183,8 @@ Public Class FrmOptions
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            ' An average that is not a number fails its range check here, before the flag is set.
+            If Not myDataIsSaved Then Exit Sub
         End Try
 
         ' Reached only when validation passed. An exception while writing AC.txt is shown, but the

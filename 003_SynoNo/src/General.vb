@@ -88,6 +88,7 @@ Module General
             noteForm.LblDate.Text = wDate.ToShortDateString()
             noteForm.ShowDialog()
             iText = noteForm.NoteTxt.Text
+            noteForm.Dispose()
         End Sub
 
         Public ReadOnly Property NoteText() As String
@@ -120,7 +121,8 @@ Module General
                 ' If the file has only a header, element 0 stays at its defaults. Its note is
                 ' Nothing, which equals "" in VB, so the rewrite loop drops it.
                 ReDim noteList(0)
-                If rStr.Peek() <> -1 Then rStr.ReadLine()
+                ' An empty file still needs its header.
+                If rStr.Peek() <> -1 Then rStr.ReadLine() Else open = True
                 Dim strLine As String
                 While rStr.Peek <> -1
                     strLine = rStr.ReadLine()
@@ -181,6 +183,7 @@ Module General
             Try
                 reg = OpenNETCF.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\EVRAFEN\QUARAREN", False)
                 MaxCycle = CInt(reg.GetValue("MaxCycle"))
+                reg.Dispose()
                 If MaxCycle = 0 Then MaxCycle = 37
             Catch ex As Exception
                 ' If the registry key cannot be opened or read, or holds no MaxCycle, the limit falls
@@ -218,7 +221,7 @@ Module General
         Dim j As Integer
         If Not System.IO.File.Exists(file) Then Exit Sub
         Dim rStr As StreamReader = System.IO.File.OpenText(file)
-        Dim Dates() As String
+        Dim Dates(-1) As String
         Dim wText() As String
         ' A file that already starts with the header is left as is. Otherwise it is reopened so
         ' its first line is read as data.
@@ -261,7 +264,7 @@ Module General
     ''' The caller must make sure the file exists.
     ''' </summary>
     Public Sub NormalizeDates(ByVal file As String)
-        Dim vDate() As String
+        Dim vDate(-1) As String
         Dim j As Integer
         Dim rStr As StreamReader = System.IO.File.OpenText(file)
         If rStr.ReadLine() = FormatAttribute Then

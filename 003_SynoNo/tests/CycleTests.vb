@@ -19,6 +19,18 @@ Public Class CycleTests
     End Sub
 
     <Fact>
+    Public Sub AfterDataTxtIsRemovedTheNextMonthShowsWithTheDefaultAverage()
+        WriteData(Today.AddDays(-40), Today.AddDays(-10))
+        Start()
+        File.Delete(DataFile("Data.txt"))
+        File.Delete(HomeDir & "\Data.txt")
+        Ui.Click(Calendar.Inc)
+
+        Assert.Equal(New Date(Today.Year, Today.Month, 1).AddMonths(1), ShownMonth(Calendar))
+        Assert.Equal(28, AverageCycle)
+    End Sub
+
+    <Fact>
     Public Sub MarkingACycleStartWritesDataTxtDrawsItAndCopiesItHome()
         Start()
         Dim day As Date = Today.AddDays(-3)

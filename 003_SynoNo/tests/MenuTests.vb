@@ -99,6 +99,7 @@ Public Class MenuTests
         Start()
         Dim stayedOpen As New List(Of Boolean)
         Dim reset As String = Nothing
+        Dim savedAnyway As Object = Nothing
         SaveSettings(Sub(o)
                          For Each field As NumericUpDown In New NumericUpDown() {o.NumAverage, o.NumOvulation, o.NumMenstruation}
                              ' Emptied as typing does, in the box's own text field.
@@ -106,6 +107,9 @@ Public Class MenuTests
                              o.Close()
                              stayedOpen.Add(o.Visible)
                          Next
+                         o.NumAverage.Controls.OfType(Of TextBox)().Single().Text = "2-8"
+                         o.Close()
+                         savedAnyway = Setting("MinCycle")
                          o.NumAverage.Text = "36"
                          o.Close()
                          stayedOpen.Add(o.Visible)
@@ -115,9 +119,11 @@ Public Class MenuTests
                      End Sub)
 
         Assert.Equal({True, True, True, True}, stayedOpen)
-        Assert.Equal(5, Ui.Messages.Count)
+        Assert.Equal(6, Ui.Messages.Count)
         Assert.Contains("The average cycle can't contain an empty value.", Ui.Messages(0))
-        Assert.Contains("The average cycle value be between the max and the min values.", Ui.Messages(3))
+        Assert.Contains("2-8", Ui.Messages(3))
+        Assert.Null(savedAnyway)
+        Assert.Contains("The average cycle value be between the max and the min values.", Ui.Messages(4))
         Assert.Equal("28 22 35 14 5", reset)
         Assert.Equal("22", Setting("MinCycle"))
     End Sub

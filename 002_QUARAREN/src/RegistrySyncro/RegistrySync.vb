@@ -43,7 +43,7 @@ Public Class RegistrySync
                 ValueName = ValueName.Substring(0, InStr(ValueName, ":") - 1)
                 Value = MyRecord.Substring(InStr(MyRecord, ":"))
                 Try
-                    MainKey = Registry.LocalMachine.OpenSubKey(RegKey, True)
+                    MainKey = Registry.LocalMachine.CreateSubKey(RegKey)
                     MainKey.SetValue(ValueName, Value)
                     MainKey.Close()
                 Catch exc As Exception

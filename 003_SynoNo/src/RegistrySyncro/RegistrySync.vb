@@ -61,7 +61,7 @@ Public Class RegistrySync
       Ime = Ime.Substring(0, InStr(Ime, ":") - 1)
       Syrinqva = NoviuStroq.Substring(InStr(NoviuStroq, ":"))
       Try
-        MainKey = OpenNETCF.Win32.Registry.LocalMachine.OpenSubKey(Kluch, True)
+        MainKey = OpenNETCF.Win32.Registry.LocalMachine.CreateSubKey(Kluch)
         MainKey.SetValue(Ime, Syrinqva)
         MainKey.Dispose()
       Catch ex As Exception
