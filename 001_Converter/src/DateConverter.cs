@@ -12,18 +12,15 @@ namespace Converter
         public static DateTime DBtoLocale(string date)
         {
             string[] list = date.Split(new char[] { '/' });
-            DateTime result = new DateTime(Convert.ToInt32(list[2]), Convert.ToInt32(list[0]), Convert.ToInt32(list[1]));
-            return result;
+            return new DateTime(Convert.ToInt32(list[2]), Convert.ToInt32(list[0]), Convert.ToInt32(list[1]));
         }
 
         public static string LocaleToDB(DateTime date)
         {
             // No zero padding, so 3 March 2024 becomes "3/3/2024".
-            string result = date.Month.ToString() + '/' +
-                            date.Day.ToString() + '/' +
-                            date.Year;
-
-            return result;
+            return date.Month.ToString() + '/' +
+                   date.Day.ToString() + '/' +
+                   date.Year;
         }
 
         public static string[] Normalize(string[] dates)
@@ -48,7 +45,7 @@ namespace Converter
                 {
                     try
                     {
-                        var tempDate = Convert.ToDateTime(i, cult);
+                        Convert.ToDateTime(i, cult);
                     }
                     catch (FormatException)
                     {
@@ -74,9 +71,8 @@ namespace Converter
                 int counter = 0;
                 foreach (var i in dates)
                 {
-                    var tempDate = Convert.ToDateTime(i, currentCulture);
                     // Overwrites the caller's array in place and returns that same array.
-                    dates[counter] = DateConverter.LocaleToDB(tempDate);
+                    dates[counter] = LocaleToDB(Convert.ToDateTime(i, currentCulture));
                     counter++;
                 }
                 return dates;
