@@ -80,7 +80,6 @@ Public Class ClassCalendar
             Dim wLastDay As Date = wFirstDay.AddDays(41)
             Dim wDayArr As Integer
             If IO.File.Exists(Application.StartupPath & "\Data.txt") Then
-                Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
                 Dim sr As IO.StreamReader = IO.File.OpenText(Application.StartupPath & "\Data.txt")
                 ' The first line is a header; each following line holds one cycle start date.
                 sr.ReadLine()
@@ -154,7 +153,6 @@ Public Class ClassCalendar
     End Sub
 
     Private Sub PopulateNotes()
-        Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
         Dim s1 As String = "-&nbsp-"
         ReDim NotesArr(0)
         Dim wc As Integer
@@ -442,7 +440,6 @@ Public Class ClassCalendar
 
     Public ReadOnly Property TodayDayType() As String
         Get
-            Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
             Dim _toDay As String
             ' Reloads the dates and the MenstPer, OvulBeg and AverageCycle settings, so this
             ' property always uses the current files and registry values.

@@ -61,7 +61,6 @@ Public Class FrmCalendar
         ' With no data file yet, any date up to today is accepted.
         If Not File.Exists(Application.StartupPath + "\Data.txt") Then Return True
 
-        Dim myCI As CultureInfo = System.Globalization.CultureInfo.CurrentCulture
         Dim data() As Date
         Dim i, MaxCycle, MinCycle As Integer
         Dim sr As StreamReader
@@ -117,7 +116,6 @@ Public Class FrmCalendar
     End Function
 
     Private Function CheckClearPossibility() As Boolean
-        Dim myCI As CultureInfo = System.Globalization.CultureInfo.CurrentCulture
 
         ' Without a data file there is nothing to clear.
         If Not File.Exists(Application.StartupPath + "\Data.txt") Then Return False
@@ -147,7 +145,6 @@ Public Class FrmCalendar
     End Function
     Private Sub WriteCycles(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Обработчик для пункта меню "Начало цикла"
-        Dim myCI As CultureInfo = System.Globalization.CultureInfo.CurrentCulture
         Dim i As Integer = 0
 
         ' A new file must start with the format header, which every reader skips.
@@ -273,7 +270,6 @@ Public Class FrmCalendar
     End Sub
 
     Private Sub MenuItemHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemHelp.Click
-        Dim proc As Process = New Process
 
         ' Mono's shell execute hands no document to an opener, so the desktop's opener is started.
         System.Diagnostics.Process.Start("xdg-open", """" & IO.Path.Combine(Application.StartupPath, "quararen.chm") & """")
@@ -557,7 +553,6 @@ Public Class FrmCalendar
     End Sub
 
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
-        Dim proc As Process = New Process
 
         System.Diagnostics.Process.Start(Application.StartupPath + "\gbfsync.exe")
     End Sub

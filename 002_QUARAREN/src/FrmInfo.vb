@@ -50,7 +50,6 @@ Partial Public Class FrmInfo
     Private CyclesSorted As OrderCycles
 
     Private Sub Populate_LVcyc(ByVal OrderBY As OrderCycles)
-        Dim CurrentCulture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
 
         Dim DataArr(-1) As DateTime
         Dim Duration As Integer
@@ -176,7 +175,6 @@ Partial Public Class FrmInfo
     Private NotesSorted As OrderNotes
 
     Private Sub Populate_LVnotes(ByVal OrderBy As OrderNotes)
-        Dim CurrentCulture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
 
         Dim Separator As String = "-&nbsp-"
 

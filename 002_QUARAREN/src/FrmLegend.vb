@@ -88,20 +88,13 @@ Public Class FrmLegend
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
 
-        Dim btn As New System.Windows.Forms.Button, ObjegLr As Graphics = e.Graphics
+        Dim ObjegLr As Graphics = e.Graphics
 
         ' Called on every paint, so a theme changed while the legend is open shows at the next
         ' repaint.
         Place_Pics()
 
-        Dim Pn As Drawing.Pen
-        Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim BlackBrush As New Drawing.SolidBrush(Drawing.Color.Black)
-        Dim LightCoralBrush As New Drawing.SolidBrush(Drawing.Color.LightCoral)
-        Dim LightSkyBlueBrush As New Drawing.SolidBrush(Drawing.Color.LightSkyBlue)
-        Dim RedPen As New Drawing.Pen(Drawing.Color.Red)
-        Dim BluePen As New Drawing.Pen(Drawing.Color.DodgerBlue)
-        Dim GreenPen As New Drawing.Pen(Drawing.Color.Green)
         Dim GreenBrush As New Drawing.SolidBrush(Drawing.Color.Green)
         Dim DayBrush As New Drawing.SolidBrush(Drawing.Color.DarkBlue)
         Dim WhiteBrush As New Drawing.SolidBrush(Drawing.Color.White)
@@ -129,7 +122,6 @@ Public Class FrmLegend
 
         'Of my Diplayed one by one in the days
         Dim offy As Integer = 22
-        Dim offx As Integer = 22
 
         Dim fontM As Drawing.Font = New Drawing.Font("Tahoma", 8, FontStyle.Regular)
 

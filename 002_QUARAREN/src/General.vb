@@ -163,8 +163,7 @@ Module General
         Public Sub OpenTextNote(ByVal wDate As Date)
             Dim MyFront As New FrmNote
             Dim SeparatorCode As String = "-&nbsp-"
-            Dim i As Integer, wCulture As System.Globalization.CultureInfo
-            wCulture = System.Globalization.CultureInfo.CurrentCulture
+            Dim i As Integer
             iDate = wDate
             With MyFront
                 .Location = New System.Drawing.Point(60, 50)
@@ -199,8 +198,6 @@ Module General
             Dim noteslines As StreamWriter, row As String
             Dim i As Integer, noteModified As Boolean
             Dim Arry() As Notes
-            Dim wCulture As System.Globalization.CultureInfo
-            wCulture = System.Globalization.CultureInfo.CurrentCulture
             Dim wProcess As Boolean = True
             If wText = "<Type here your note>" Then
                 Exit Sub

@@ -100,10 +100,8 @@ Public Class ClassCalendar
 		End With
 
         If File.Exists(MyPath + "\Data.txt") Then
-            Dim wDialect As System.Globalization.CultureInfo
             Dim wStream As System.IO.StreamReader
             Dim wData As Date
-            wDialect = System.Globalization.CultureInfo.CurrentCulture
             wStream = File.OpenText(MyPath + "\Data.txt")
             wStream.ReadLine()
             While wStream.Peek <> -1
@@ -200,13 +198,11 @@ Public Class ClassCalendar
         Loop Until wCount > 41
     End Sub
     Private Sub PopulateNotes()
-        Dim wDialect As System.Globalization.CultureInfo
         Dim wStream As System.IO.StreamReader
         Dim wFileLine As String
         Dim wPoint As String = "-&nbsp-"
         Dim wCounter As Integer
         ReDim NotesArr(0)
-        wDialect = System.Globalization.CultureInfo.CurrentCulture
         wStream = File.OpenText(MyPath + "\notes.txt")
         ' The first line of notes.txt is a header and is skipped.
         wFileLine = wStream.ReadLine
@@ -544,9 +540,7 @@ Public Class ClassCalendar
             Dim wResult As String
             Dim T(-1) As Date
             Dim q As Integer
-			Dim wDialect As System.Globalization.CultureInfo
 			Dim wStream As System.IO.StreamReader
-            wDialect = System.Globalization.CultureInfo.CurrentCulture
             ' Every read of this property re-runs ReadingDS and re-reads Data.txt, so
             ' DrawCalendar's two uses read the disk twice.
             ReadingDS()

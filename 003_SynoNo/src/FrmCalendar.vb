@@ -28,17 +28,14 @@ Public Class FrmCalendar
         Public ThreadId As Integer
     End Class
     Public Shared Function CreateProcess(ByVal ExeName As String, ByVal CmdLine As String, ByVal pi As ProcessInfo) As Boolean
-        Dim dis As Integer = -1
-        Dim ret As Integer
         Dim si() As Byte
-        Dim dw As Integer = 0
         ' pi is passed ByVal, so this new object is only visible inside this function.
         If pi Is Nothing Then
             pi = New ProcessInfo()
         End If
         ' The native call receives a 129-byte zeroed buffer as its startup info argument.
         si = New Byte(1 + (4 * 32) - 1) {}
-        ret = CreateProcess(ExeName, CmdLine, IntPtr.Zero, IntPtr.Zero, 0, 0, IntPtr.Zero, IntPtr.Zero, si, pi)
+        CreateProcess(ExeName, CmdLine, IntPtr.Zero, IntPtr.Zero, 0, 0, IntPtr.Zero, IntPtr.Zero, si, pi)
         ' Returns True whatever the native call returned.
         Return True
     End Function
@@ -87,8 +84,6 @@ Public Class FrmCalendar
     '------------------------------------------------------------------------------------------
     'Эта личка для проверки, можно ли добавить цикл, либо очистить. 
     Private Function CheckAddPossibility() As Boolean
-        Dim CultureInfo As CultureInfo = CultureInfo.CurrentCulture
-        Dim wCountDay As Integer
         Dim wCountData As Integer
         ' Future dates can never be marked as a cycle start.
         If Cl.SelectedItem.wDate > Today Then
@@ -157,7 +152,6 @@ Public Class FrmCalendar
     End Function
     '---------------------------------------------------------------------
     Private Function CheckClearPossibility() As Boolean
-        Dim CultureInfo As CultureInfo = CultureInfo.CurrentCulture
         Dim wCountData As Integer
         Dim mR As Boolean
         ' Only a day already stored as a cycle start can be cleared; with no file there is none.
@@ -190,7 +184,6 @@ Public Class FrmCalendar
     End Function
     '---------------------------------------------------------------------
     Private Sub WriteCycles(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim CultureInfo As CultureInfo = CultureInfo.CurrentCulture
         Dim wCountDay As Integer = 0
         Dim mDates() As Date
 

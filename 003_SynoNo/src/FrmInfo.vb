@@ -48,7 +48,6 @@ Public Class FrmInfo
     ''' untouched.
     ''' </summary>
     Private Sub Populate_LVcyc(ByVal OrderBY As OrderCycles)
-        Dim cultureInfo As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
         Dim wDte As DateTime
         Dim CyclesSORTorder As String
         ' The chosen order is stored so the next column click can reverse it.
@@ -139,7 +138,6 @@ Public Class FrmInfo
     ''' untouched.
     ''' </summary>
     Private Sub Populate_LVnotes(ByVal OrderBY As OrderNotes)
-        Dim cultureInfo As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
         Dim delim As String = "-&nbsp-"
         Dim NotesSORTorder As String
         NotesSorted = OrderBY

@@ -74,16 +74,9 @@ Public Class FrmLegend
     ''' </summary>
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim g As Graphics = e.Graphics
-        Dim bt As New Button
         Place_Pics()
-        Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim brBl As New SolidBrush(Color.Black)
-        Dim brW As New SolidBrush(System.Drawing.Color.LightCoral)
-        Dim pR As New Pen(Color.Red)
-        Dim pB As New Pen(Color.DodgerBlue)
-        Dim brLb As New SolidBrush(Color.LightSkyBlue)
-        Dim pG As New Pen(Color.Green)
         Dim brG As New SolidBrush(Color.Green)
         Dim brDb As New SolidBrush(Color.DarkBlue)
         Dim brWh As New SolidBrush(Color.White)
@@ -95,9 +88,6 @@ Public Class FrmLegend
 
         ' The five legend rows start here and sit 25 pixels apart.
         P_TXT = New Point(20, 50)
-        Dim h, w As Integer
-        w = 22
-        h = 22
         font = New Font("Tahoma", 8, FontStyle.Regular)
 
         imAttr = New Imaging.ImageAttributes

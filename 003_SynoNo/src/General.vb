@@ -53,7 +53,6 @@ Module General
         Public Sub OpenTextNote(ByVal wDate As DateTime)
             Dim noteForm As New FrmNote
             Dim mySeparator As String = "-&nbsp-"
-            Dim me4B As Globalization.CultureInfo = CultureInfo.CurrentCulture
             iDate = wDate
             noteForm.Location = New Point(60, 50)
             If File.Exists(MyPath & "\notes.txt") Then
@@ -105,7 +104,6 @@ Module General
 
         Public Sub WriteTextNote(ByVal wText As String, ByVal wDate As DateTime)
             Dim mySeparator As String = "-&nbsp-"
-            Dim me4B As Globalization.CultureInfo = CultureInfo.CurrentCulture
             Dim open As Boolean = True
             Dim j As Integer
             Dim noteList() As Notes
