@@ -38,7 +38,7 @@ Module General
                 MaxCycle = CInt(CycleReg.GetValue("MaxCycle"))
                 CycleReg.Close()
             Catch exp As Exception
-                MaxCycle = CInt("37")
+                MaxCycle = 37
             End Try
             NormalizeDates(Application.StartupPath + "\Data.txt")
             NormalizeNotes(Application.StartupPath + "\notes.txt")

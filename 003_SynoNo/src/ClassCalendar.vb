@@ -320,7 +320,7 @@ Public Class ClassCalendar
                 ' Date. Array.Sort moves that default to index 0, so after sorting index n holds
                 ' the latest recorded start.
                 ReDim Preserve MyLoadDate(n + 1)
-                MyLoadDate(n) = DateConverter.DateConverter.DBtoLocale(CStr(wStream.ReadLine))
+                MyLoadDate(n) = DateConverter.DateConverter.DBtoLocale(wStream.ReadLine)
                 If n > 0 Then
                     ' Gaps are summed in file order, before sorting. For starts 1 Jan, 29 Jan and
                     ' 26 Feb the gaps are 28 + 28 = 56, and with n = 3 the average below is 56 / 2

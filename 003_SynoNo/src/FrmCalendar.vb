@@ -97,10 +97,10 @@ Public Class FrmCalendar
         Dim sss As String
         Dim MinCycle As Integer = 0
         Dim MaxCycle As Integer = 0
-        sss = RegistryModule.QueryValue(&H80000002, "SOFTWARE\EVRAFEN\QUARAREN", "MinCycle")
+        sss = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "MinCycle")
 
         MinCycle = CInt(sss)
-        sss = RegistryModule.QueryValue(&H80000002, "SOFTWARE\EVRAFEN\QUARAREN", "MaxCycle")
+        sss = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "MaxCycle")
 
         MaxCycle = CInt(sss)
         ' A stored value of 0 falls back to the default range of 22 to 37 days.
@@ -325,9 +325,9 @@ Public Class FrmCalendar
         Dim LItem As ListItem
         ' Creates the settings key before it is read; missing values fall back to blue background,
         ' classic icons and bold font.
-        RegistryModule.CreateNewKey(&H80000002, "SOFTWARE\EVRAFEN\QUARAREN")
+        RegistryModule.CreateNewKey(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN")
 
-        mBackColor = RegistryModule.QueryValue(&H80000002, "SOFTWARE\EVRAFEN\QUARAREN", "BackColor")
+        mBackColor = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "BackColor")
         If mBackColor = Nothing Then
             mBackColor = "2"
         End If
@@ -340,7 +340,7 @@ Public Class FrmCalendar
                 BackGroundColor = BackgroundType.Green
         End Select
 
-        mIconsSet = RegistryModule.QueryValue(&H80000002, "SOFTWARE\EVRAFEN\QUARAREN", "IconsSet")
+        mIconsSet = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "IconsSet")
         If mIconsSet = Nothing Then
             mIconsSet = "1"
         End If
@@ -353,7 +353,7 @@ Public Class FrmCalendar
                 IconsSet = IconsSetType.Butterfly
         End Select
 
-        mFStyle = RegistryModule.QueryValue(&H80000002, "SOFTWARE\EVRAFEN\QUARAREN", "FontStyle")
+        mFStyle = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "FontStyle")
         If mFStyle = Nothing Then
             mFStyle = "1"
         End If

@@ -82,7 +82,7 @@ Public Class FrmInfo
                     ' The latest cycle has no following date, so its duration is shown as 0.
                     CyDuration = 0
                 End If
-                wDte = CDate(vCycles(I))
+                wDte = vCycles(I)
                 Dim CyRow As DataRow
                 CyRow = CyclesTable.NewRow
                 CyRow("wDte") = wDte

@@ -186,7 +186,7 @@ Module General
             Catch ex As Exception
                 ' If the registry key cannot be opened or read, or holds no MaxCycle, the limit falls
                 ' back to 37 days.
-                MaxCycle = CInt("37")
+                MaxCycle = 37
             End Try
             ' Both files are converted to the fixed format first, so DBtoLocale can parse them
             ' below. NormalizeDates does not check that the file exists; the File.Exists test
