@@ -17,11 +17,11 @@ Public Class FrmCalendar
 
         'Добавьте любой код инициализации после вызова InitializeComponent
 
-        InitializeComponent2()
+        InitializeButtons()
 
     End Sub
 
-    Private Sub InitializeComponent2()
+    Private Sub InitializeButtons()
         Me.BtnToday = New QUARAREN.AdvancedButton
         Me.BtnToday.Bounds = New System.Drawing.Rectangle(184, 0, 56, 20)
         Me.BtnToday.Icon = New Bitmap(asm.GetManifestResourceStream("QUARAREN.totoday.gif"))
@@ -253,7 +253,7 @@ Public Class FrmCalendar
     End Sub
 
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        FrmLegend_Sub()
+        ShowLegend()
     End Sub
 
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
@@ -275,7 +275,7 @@ Public Class FrmCalendar
         System.Diagnostics.Process.Start("xdg-open", """" & IO.Path.Combine(Application.StartupPath, "quararen.chm") & """")
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmCalendar_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AddToAS_autorun()
 
         Dim LocalBackColor, LocalIconsSet, LocalFontStyle As String
@@ -432,7 +432,7 @@ Public Class FrmCalendar
 
 
     End Sub
-    Private Sub MonthCombo_SelectedIndexChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles MonthCombo.SelectedIndexChanged
+    Private Sub MonthCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MonthCombo.SelectedIndexChanged
 
         Dim L As ListItem = MonthCombo.SelectedItem
         General.MyMonth = L.ID
@@ -501,7 +501,7 @@ Public Class FrmCalendar
         Cl.Initialize()
     End Sub
 
-    Private Sub FrmLegend_Sub()
+    Private Sub ShowLegend()
         Dim ResultDialog As QUARAREN.FrmLegend = New FrmLegend
         ResultDialog.ShowDialog()
 

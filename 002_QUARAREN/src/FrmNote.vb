@@ -10,11 +10,11 @@ Public Class FrmNote
 
         ' Adds the close button, the only visible way to close this borderless form without a
         ' control box.
-        Me.InitializeComponent2()
+        Me.InitializeButtons()
 
     End Sub
 
-    Private Sub InitializeComponent2()
+    Private Sub InitializeButtons()
 
         BtnClose = New AdvancedButton
 

@@ -49,12 +49,12 @@ Public Class FrmCalendar
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        InitializeComponent2()
+        InitializeButtons()
         'Add any initialization after the InitializeComponent() call
 
     End Sub
 
-    Private Sub InitializeComponent2()
+    Private Sub InitializeButtons()
         '
         'BtnToday
         '
@@ -292,7 +292,7 @@ Public Class FrmCalendar
     End Sub
 
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        FrmLegend_Sub()
+        ShowLegend()
     End Sub
 
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
@@ -317,7 +317,7 @@ Public Class FrmCalendar
         CreateProcess(exeName, cmdLine, pi)
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmCalendar_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim mFStyle As String
         Dim mBackColor As String
         Dim mIconsSet As String
@@ -457,7 +457,7 @@ Public Class FrmCalendar
         End If
     End Sub
 
-    Private Sub MonthCombo_SelectedIndexChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles MonthCombo.SelectedIndexChanged
+    Private Sub MonthCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MonthCombo.SelectedIndexChanged
         Dim Lbl As ListItem = MonthCombo.SelectedItem
         ' The ListItem ID holds the month number 1 to 12; the selected index is the month minus
         ' one.
@@ -531,11 +531,11 @@ Public Class FrmCalendar
 
     End Sub
    
-    Private Sub FrmLegend_Sub()
+    Private Sub ShowLegend()
 
-        Dim FrmLegend_ As New FrmLegend
+        Dim legend As New FrmLegend
 
-        FrmLegend_.ShowDialog()
+        legend.ShowDialog()
 
     End Sub
     Private Structure Notes

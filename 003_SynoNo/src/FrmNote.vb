@@ -5,7 +5,7 @@ Public Class FrmNote
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        InitializeComponent2()
+        InitializeButtons()
         'Add any initialization after the InitializeComponent() call
 
     End Sub
@@ -13,7 +13,7 @@ Public Class FrmNote
     Friend WithEvents BtnClose As New AdvancedButton
     Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
-    Private Sub InitializeComponent2()
+    Private Sub InitializeButtons()
         Me.BtnClose = New AdvancedButton
         Me.BtnClose.Bounds = New System.Drawing.Rectangle(106, 2, 12, 12)
         Me.BtnClose.Icon = New System.Drawing.Bitmap(asm.GetManifestResourceStream("SynoNo.close.gif"))
