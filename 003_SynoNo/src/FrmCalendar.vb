@@ -222,9 +222,9 @@ Public Class FrmCalendar
         wOutcount.Close()
         Cl.GoToMonth(Convert.ToInt32(CmYear.Value), MonthCombo.SelectedIndex + 1)
         Cl.Refresh(CreateGraphics)
-        ' Pushes the changed data out to the home folder, the reverse of CopyFilesToHomeDir on
+        ' Pushes the changed data out to the home folder, the reverse of CopyFilesFromHomeDir on
         ' activation.
-        CopyFilesFromHomeDir()
+        CopyFilesToHomeDir()
     End Sub
     '---------------------------------------------------------------------------
     Private Sub ClearCycles(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -267,7 +267,7 @@ Public Class FrmCalendar
         CheckForAbnormalIntervals()
         Cl.GoToMonth(Convert.ToInt32(CmYear.Value), MonthCombo.SelectedIndex + 1)
         Cl.Refresh(CreateGraphics)
-        CopyFilesFromHomeDir()
+        CopyFilesToHomeDir()
     End Sub
     '--------------------------------------------------------------------------
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
@@ -283,7 +283,7 @@ Public Class FrmCalendar
             Cl.GoToMonth(Convert.ToInt32(CmYear.Value), MonthCombo.SelectedIndex + 1)
             Cl.Refresh(CreateGraphics)
         End If
-        If mForm.NotesChanged Then CopyFilesFromHomeDir()
+        If mForm.NotesChanged Then CopyFilesToHomeDir()
 
     End Sub
 
@@ -390,7 +390,7 @@ Public Class FrmCalendar
         End If
         ' Text files are copied in from the home folder before regsync.txt is loaded into the
         ' registry.
-        CopyFilesToHomeDir()
+        CopyFilesFromHomeDir()
         LoadSyncFileValuesToReg()
     End Sub
 
@@ -553,7 +553,7 @@ Public Class FrmCalendar
         Mynote.WriteTextNote(Mynote.NoteText, Cl.SelectedItem.wDate)
         Cl.GoToMonth(Convert.ToInt32(CmYear.Value), MonthCombo.SelectedIndex + 1)
         Cl.Refresh(CreateGraphics)
-        CopyFilesFromHomeDir()
+        CopyFilesToHomeDir()
     End Sub
     Private Sub LoadSyncFileValuesToReg()
         Dim SyncFilePath As String = MyPath + "\regsync.txt"
@@ -562,7 +562,7 @@ Public Class FrmCalendar
         regsync = Nothing
 
     End Sub
-    Private Sub CopyFilesToHomeDir()
+    Private Sub CopyFilesFromHomeDir()
         Dim mydir As String = "\Program Files\Girls Best Friend"
         Dim MyAppPath As String = System.IO.Path.GetDirectoryName( _
             System.Reflection.Assembly.GetExecutingAssembly().Location)

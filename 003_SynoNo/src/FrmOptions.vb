@@ -243,7 +243,7 @@ Public Class FrmOptions
         ' Only MinCycle, MaxCycle, Ovulation and Menstruation are listed for synchronisation.
         ' BackColor, IconsSet and FontStyle are not.
         Call SaveRegValuesToSyncFile()
-        Call CopyFilesFromHomeDir()
+        Call CopyFilesToHomeDir()
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click

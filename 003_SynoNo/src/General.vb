@@ -320,7 +320,7 @@ Module General
         End Select
     End Sub
 
-    Public Sub CopyFilesFromHomeDir()
+    Public Sub CopyFilesToHomeDir()
         Dim homeDir As String = "\Program Files\Girls Best Friend"
         Dim execDir As String = Reflection.Assembly.GetExecutingAssembly().Location
         execDir = Path.GetDirectoryName(execDir)

@@ -1,7 +1,7 @@
 ' Stand-in for gbfsync.exe, the desktop-to-handheld sync program that QUARAREN starts from
 ' Tools > Synchronize now and registers to start when a handheld connects. It is not in this
 ' repository and no package registry serves it. It copies the data files between its own folder,
-' which is QUARAREN's, and the handheld's home folder that SynoNo's CopyFilesToHomeDir names, each
+' which is QUARAREN's, and the handheld's home folder that SynoNo's CopyFilesFromHomeDir names, each
 ' file's newer copy over the older. The environment variable GBFSYNC_HOME points it at another home
 ' folder.
 Imports System.IO
