@@ -37,9 +37,9 @@ Public Class ClassCalendar
 
     Private imAttr As System.Drawing.Imaging.ImageAttributes
     Private asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-    Private PicOne, PicTwo, PicThree, PicFour, PicFive, PicNote As Bitmap
+    Private PicToday, PicNote As Bitmap
     Private ThIconM, ThIconO As ThemePic, ThIconMP, ThIconOP As ThemePic
-    Private BackOne As Bitmap
+    Private PicBack As Bitmap
     Private Squares() As DayItem
     Private Cycles() As Date
     Private NotesArr() As Date
@@ -97,9 +97,9 @@ Public Class ClassCalendar
 
     Public Sub PlacePics()
         Select Case General.BackGroundColor
-            Case General.BackgroundType.Blue : BackOne = New Bitmap(asm.GetManifestResourceStream("QUARAREN.Back4.gif"))
-            Case General.BackgroundType.Green : BackOne = New Bitmap(asm.GetManifestResourceStream("QUARAREN.back3.gif"))
-            Case General.BackgroundType.None : BackOne = Nothing
+            Case General.BackgroundType.Blue : PicBack = New Bitmap(asm.GetManifestResourceStream("QUARAREN.Back4.gif"))
+            Case General.BackgroundType.Green : PicBack = New Bitmap(asm.GetManifestResourceStream("QUARAREN.back3.gif"))
+            Case General.BackgroundType.None : PicBack = Nothing
         End Select
         Select Case General.IconsSet
             Case General.IconsSetType.Classic
@@ -130,7 +130,7 @@ Public Class ClassCalendar
                 ThIconOP.Icon = New Bitmap(asm.GetManifestResourceStream("QUARAREN.ovul_pred_butter.gif"))
                 ThIconOP.X_move = 11 : ThIconOP.Y_move = -8
         End Select
-        PicFive = New Bitmap(asm.GetManifestResourceStream("QUARAREN.Today.gif"))
+        PicToday = New Bitmap(asm.GetManifestResourceStream("QUARAREN.Today.gif"))
         PicNote = New Bitmap(asm.GetManifestResourceStream("QUARAREN.note.gif"))
     End Sub
 
@@ -300,7 +300,7 @@ Public Class ClassCalendar
         Dim _Graph As Graphics = Graphics.FromImage(_RectAll)
         _Graph.FillRectangle(New SolidBrush(Color.White), Left, Top, Width, Height)
         imAttr = New System.Drawing.Imaging.ImageAttributes
-        If Not IsNothing(BackOne) Then _Graph.DrawImage(BackOne, New Rectangle(Left, Top, 240, 275), 0, 0, 240, 275, GraphicsUnit.Pixel, imAttr)
+        If Not IsNothing(PicBack) Then _Graph.DrawImage(PicBack, New Rectangle(Left, Top, 240, 275), 0, 0, 240, 275, GraphicsUnit.Pixel, imAttr)
         Dim wPen As System.Drawing.Pen = New Pen(Color.Gray)
         Dim wPoint As Point = New Point(Left + 35, 40)
         With wPoint : _Graph.DrawLine(wPen, .X, .Y, .X + 7 * 25, .Y) : End With
@@ -352,8 +352,8 @@ Public Class ClassCalendar
                 Else
                     _Graph.DrawString(Squares(i).wDate.Day.ToString, New Font("Tahoma", 8.5, General.wFont), New SolidBrush(Color.Green), Squares(i).Location.X, Squares(i).Location.Y)
                     imAttr = New System.Drawing.Imaging.ImageAttributes
-                    imAttr.SetColorKey(PicFive.GetPixel(0, 0), PicFive.GetPixel(0, 0))
-                    _Graph.DrawImage(PicFive, New Rectangle(Squares(i).Location.X, Squares(i).Location.Y + 12, 20, 6), 0, 0, 20, 6, GraphicsUnit.Pixel, imAttr)
+                    imAttr.SetColorKey(PicToday.GetPixel(0, 0), PicToday.GetPixel(0, 0))
+                    _Graph.DrawImage(PicToday, New Rectangle(Squares(i).Location.X, Squares(i).Location.Y + 12, 20, 6), 0, 0, 20, 6, GraphicsUnit.Pixel, imAttr)
                 End If
             End If
         Next

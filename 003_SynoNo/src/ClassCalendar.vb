@@ -28,17 +28,13 @@ Public Class ClassCalendar
 #Region "Private Declarations"
     Private imAttr As System.Drawing.Imaging.ImageAttributes
     Private asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-    Private PicOne As Bitmap
-    Private PicTwo As Bitmap
-    Private PicThree As Bitmap
-    Private PicFour As Bitmap
-    Private PicFive As Bitmap
+    Private PicToday As Bitmap
     Private PicNote As Bitmap
     Private ThIconM As ThemePic
     Private ThIconO As ThemePic
     Private ThIconMP As ThemePic
     Private ThIconOP As ThemePic
-    Private BackOne As Bitmap
+    Private PicBack As Bitmap
     Private Squares As DayItem()
 	Private Cycles As Date()
 	Private NotesArr As Date()
@@ -118,11 +114,11 @@ Public Class ClassCalendar
     Public Sub PlacePics()
         Select Case BackGroundColor
             Case BackgroundType.Blue
-                BackOne = New Bitmap(asm.GetManifestResourceStream("SynoNo.Back4.gif"))
+                PicBack = New Bitmap(asm.GetManifestResourceStream("SynoNo.Back4.gif"))
             Case BackgroundType.Green
-                BackOne = New Bitmap(asm.GetManifestResourceStream("SynoNo.back3.gif"))
+                PicBack = New Bitmap(asm.GetManifestResourceStream("SynoNo.back3.gif"))
             Case BackgroundType.None
-                BackOne = Nothing
+                PicBack = Nothing
         End Select
         Select Case IconsSet
             Case IconsSetType.Classic
@@ -165,7 +161,7 @@ Public Class ClassCalendar
                 ThIconOP.X_move = 11
                 ThIconOP.Y_move = -8
         End Select
-        PicFive = New Bitmap(asm.GetManifestResourceStream("SynoNo.Today.gif"))
+        PicToday = New Bitmap(asm.GetManifestResourceStream("SynoNo.Today.gif"))
         PicNote = New Bitmap(asm.GetManifestResourceStream("SynoNo.note.gif"))
     End Sub
     Private Sub PlaceSquares()
@@ -375,8 +371,8 @@ Public Class ClassCalendar
         g.FillRectangle(New SolidBrush(Color.White), Left, Top, Me.Width, Me.Height)
 
         imAttr = New System.Drawing.Imaging.ImageAttributes()
-        If Not IsNothing(BackOne) Then
-            g.DrawImage(BackOne, New Rectangle(Left, Top, 240, 275), 0, 0, 240, 275, GraphicsUnit.Pixel, imAttr)
+        If Not IsNothing(PicBack) Then
+            g.DrawImage(PicBack, New Rectangle(Left, Top, 240, 275), 0, 0, 240, 275, GraphicsUnit.Pixel, imAttr)
         End If
         Dim wMyPen As New Pen(Color.Gray)
         Dim wPoint As New Point(Left + 35, 40)
@@ -440,9 +436,9 @@ Public Class ClassCalendar
                     g.DrawString(Squares(I).wDate.Day.ToString, New Font("Tahoma", 8.5F, wFont), New SolidBrush(Color.Green), Squares(I).Location.X, Squares(I).Location.Y)
 
                     imAttr = New System.Drawing.Imaging.ImageAttributes()
-                    imAttr.SetColorKey(PicFive.GetPixel(0, 0), PicFive.GetPixel(0, 0))
+                    imAttr.SetColorKey(PicToday.GetPixel(0, 0), PicToday.GetPixel(0, 0))
                     ' The today marker sits 12 px below the day number.
-                    g.DrawImage(PicFive, New Rectangle(Squares(I).Location.X, Squares(I).Location.Y + 12, 20, 6), 0, 0, 20, 6, GraphicsUnit.Pixel, imAttr)
+                    g.DrawImage(PicToday, New Rectangle(Squares(I).Location.X, Squares(I).Location.Y + 12, 20, 6), 0, 0, 20, 6, GraphicsUnit.Pixel, imAttr)
                 End If
             End If
         Next
