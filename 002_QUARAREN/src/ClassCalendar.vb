@@ -248,7 +248,7 @@ Public Class ClassCalendar
     End Sub
 
     Private Sub ReadingDS()
-        Dim Center As Integer
+        Dim GapSum As Integer
         If IO.File.Exists(Application.StartupPath & "\Data.txt") Then
             n = 0 : ReDim Preserve MyLoadDate(0)
             Dim sr As IO.StreamReader = IO.File.OpenText(Application.StartupPath & "\Data.txt")
@@ -257,9 +257,9 @@ Public Class ClassCalendar
                 ReDim Preserve MyLoadDate(n + 1)
                 MyLoadDate(n) = DateConverter.DBtoLocale(sr.ReadLine)
                 ' Gaps are summed in file order before sorting. With n dates there are n - 1 gaps,
-                ' e.g. starts on 1 Jan, 29 Jan and 28 Feb give gaps 28 and 30, so Center = 58 and
+                ' e.g. starts on 1 Jan, 29 Jan and 28 Feb give gaps 28 and 30, so GapSum = 58 and
                 ' the average is 29.
-                If n > 0 Then Center += Microsoft.VisualBasic.DateDiff(DateInterval.Day, MyLoadDate(n - 1), MyLoadDate(n))
+                If n > 0 Then GapSum += Microsoft.VisualBasic.DateDiff(DateInterval.Day, MyLoadDate(n - 1), MyLoadDate(n))
                 n += 1
             Loop
             sr.Close()
@@ -273,7 +273,7 @@ Public Class ClassCalendar
         Else : General.NoFile = True : n = 0
         End If
         If n > 1 Then
-            AverageCycle = Center / (n - 1)
+            AverageCycle = GapSum / (n - 1)
         Else
             ' With fewer than two dates there is no gap to average, so a saved value or 28 is
             ' used.

@@ -547,9 +547,9 @@ Public Class FrmCalendar
         'Загружает из файла regsync.txt значения в реестр 
         Dim location As String = Application.StartupPath + "\regsync.txt"
 
-        Dim KeyArr As QUARAREN.RegistrySyncro.RegistrySync = New QUARAREN.RegistrySyncro.RegistrySync(location)
-        KeyArr.SaveToRegistry()
-        KeyArr = Nothing
+        Dim regSync As QUARAREN.RegistrySyncro.RegistrySync = New QUARAREN.RegistrySyncro.RegistrySync(location)
+        regSync.SaveToRegistry()
+        regSync = Nothing
     End Sub
 
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click

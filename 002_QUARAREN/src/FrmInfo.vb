@@ -57,23 +57,23 @@ Partial Public Class FrmInfo
 
         Dim LVitem As ListViewItem
         Dim SubItem As ListViewItem.ListViewSubItem
-        Dim String1 As System.IO.StreamReader
+        Dim reader As System.IO.StreamReader
 
         ' The current order is stored so the next column click can toggle it.
         CyclesSorted = OrderBY
 
         If System.IO.File.Exists(Application.StartupPath & "\" & "Data.txt") Then
-            String1 = System.IO.File.OpenText(Application.StartupPath & "\" & "Data.txt")
+            reader = System.IO.File.OpenText(Application.StartupPath & "\" & "Data.txt")
             ' The first line is skipped as a header, the same way Notes.txt is read.
-            String1.ReadLine()
+            reader.ReadLine()
 
             Dim i As Integer
-            While String1.Peek <> -1
+            While reader.Peek <> -1
                 ReDim Preserve DataArr(i)
-                DataArr(i) = DBtoLocale(String1.ReadLine)
+                DataArr(i) = DBtoLocale(reader.ReadLine)
                 i += 1
             End While
-            String1.Close()
+            reader.Close()
             ' The sort must come before the duration loop, because each duration compares
             ' neighbours. Once sorted, no duration is negative, so the "Duration >= 0" filter
             ' keeps every row.
@@ -194,13 +194,13 @@ Partial Public Class FrmInfo
             Dim Arr() As DataRow
             Dim Order As String
 
-            Dim String1 As System.IO.StreamReader
-            String1 = System.IO.File.OpenText(Application.StartupPath & "\" & "notes.txt")
-            If String1.Peek <> -1 Then String1.ReadLine()  ' legge la prima riga che contiene il nome delle colonne
+            Dim reader As System.IO.StreamReader
+            reader = System.IO.File.OpenText(Application.StartupPath & "\" & "notes.txt")
+            If reader.Peek <> -1 Then reader.ReadLine()  ' legge la prima riga che contiene il nome delle colonne
 
-            While String1.Peek <> -1
+            While reader.Peek <> -1
                 Dim Tmp As String
-                Tmp = String1.ReadLine
+                Tmp = reader.ReadLine
 
                 nrow = dt.NewRow
                 nrow("Dte") = DBtoLocale(Strings.Left(Tmp, InStr(Tmp, Separator, CompareMethod.Binary) - 1))
@@ -210,7 +210,7 @@ Partial Public Class FrmInfo
                 nrow("Note") = RTrim(Strings.Left(Strings.Right(Tmp, Len(Tmp) - InStr(Tmp, Separator, CompareMethod.Binary) - 6), 20)) & "..."
                 dt.Rows.Add(nrow)
             End While
-            String1.Close()
+            reader.Close()
 
             Select Case OrderBy
                 Case OrderNotes.DateASC

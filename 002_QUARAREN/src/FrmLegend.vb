@@ -88,7 +88,7 @@ Public Class FrmLegend
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
 
-        Dim ObjegLr As Graphics = e.Graphics
+        Dim g As Graphics = e.Graphics
 
         ' Called on every paint, so a theme changed while the legend is open shows at the next
         ' repaint.
@@ -99,7 +99,7 @@ Public Class FrmLegend
         Dim DayBrush As New Drawing.SolidBrush(Drawing.Color.DarkBlue)
         Dim WhiteBrush As New Drawing.SolidBrush(Drawing.Color.White)
 
-        ObjegLr.FillRectangle(New Drawing.SolidBrush(Color.White), New Rectangle(0, 0, Me.Width, Me.Height))
+        g.FillRectangle(New Drawing.SolidBrush(Color.White), New Rectangle(0, 0, Me.Width, Me.Height))
 
         Dim Legend As New Point(15, 5)
 
@@ -112,7 +112,7 @@ Public Class FrmLegend
         Dim fontT As Drawing.Font = New Drawing.Font("Tahoma", 10, FontStyle.Bold)
         'Draw String ( The Text On Rectangle )        
 
-        ObjegLr.DrawString("SIGNS USED IN THE CALENDAR", fontT, BlackBrush, Point.X + 5, Point.Y + 5)
+        g.DrawString("SIGNS USED IN THE CALENDAR", fontT, BlackBrush, Point.X + 5, Point.Y + 5)
 
         ' Top-left of the first symbol row; each following row sits 25 pixels lower.
         Dim PointMess As New Point(20, 50)
@@ -135,22 +135,22 @@ Public Class FrmLegend
 
         ' The 16x16 source rectangle crops a larger bitmap instead of scaling it; the other
         ' symbols use 20x16.
-        ObjegLr.DrawImage(ThIconM.Icon, New Rectangle(Point.X + 6 + ThIconM.X_move, Point.Y - 3 + ThIconM.Y_move, 16, 16), 0, 0, 16, 16, GraphicsUnit.Pixel, imAttr)
+        g.DrawImage(ThIconM.Icon, New Rectangle(Point.X + 6 + ThIconM.X_move, Point.Y - 3 + ThIconM.Y_move, 16, 16), 0, 0, 16, 16, GraphicsUnit.Pixel, imAttr)
 
         ' A white copy one pixel right and up, then the dark copy over it, keeps the day number
         ' readable on the icon.
-        ObjegLr.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 4)
-        ObjegLr.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 5)
+        g.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 4)
+        g.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 5)
 
         imAttr = New Imaging.ImageAttributes
 
         imAttr.SetColorKey( _
                ThIconO.Icon.GetPixel(0, 0), ThIconO.Icon.GetPixel(0, 0))
 
-        ObjegLr.DrawImage(ThIconO.Icon, New Rectangle(Point.X + 6 + ThIconO.X_move, Point.Y + 22 + ThIconO.Y_move, 20, 16), 0, 0, 20, 16, GraphicsUnit.Pixel, imAttr)
+        g.DrawImage(ThIconO.Icon, New Rectangle(Point.X + 6 + ThIconO.X_move, Point.Y + 22 + ThIconO.Y_move, 20, 16), 0, 0, 20, 16, GraphicsUnit.Pixel, imAttr)
 
-        ObjegLr.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 29)
-        ObjegLr.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 30)
+        g.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 29)
+        g.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 30)
 
         '*******
 
@@ -160,11 +160,11 @@ Public Class FrmLegend
         ' bitmap cannot be built.
         Dim TodayImage As New Bitmap(asm.GetManifestResourceStream("QUARAREN.Today.gif"))
 
-        ObjegLr.DrawImage(TodayImage, Point.X + 6 - 4, Point.Y + 47 + offy)
+        g.DrawImage(TodayImage, Point.X + 6 - 4, Point.Y + 47 + offy)
 
         ' Two green copies one pixel apart make the number look bold on the today mark.
-        ObjegLr.DrawString(Today.Day, fontM, GreenBrush, Point.X + 6, Point.Y + 54)
-        ObjegLr.DrawString(Today.Day, fontM, GreenBrush, Point.X + 5, Point.Y + 55)
+        g.DrawString(Today.Day, fontM, GreenBrush, Point.X + 6, Point.Y + 54)
+        g.DrawString(Today.Day, fontM, GreenBrush, Point.X + 5, Point.Y + 55)
 
         '******
         fontM = New Drawing.Font("Tahoma", 8, FontStyle.Regular)
@@ -175,22 +175,22 @@ Public Class FrmLegend
 
         ' The -7 and +7 base shift plus the theme offset: for Careful, X = 20+6-7+11 = 30 and Y =
         ' 50+72+7-6 = 123.
-        ObjegLr.DrawImage(ThIconMP.Icon, New Rectangle(Point.X + 6 - 7 + ThIconMP.X_move, Point.Y + 72 + 7 + ThIconMP.Y_move, 20, 16), 0, 0, 20, 16, GraphicsUnit.Pixel, imAttr)
+        g.DrawImage(ThIconMP.Icon, New Rectangle(Point.X + 6 - 7 + ThIconMP.X_move, Point.Y + 72 + 7 + ThIconMP.Y_move, 20, 16), 0, 0, 20, 16, GraphicsUnit.Pixel, imAttr)
 
-        ObjegLr.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 79)
+        g.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 79)
 
-        ObjegLr.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 80)
+        g.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 80)
 
         imAttr = New Imaging.ImageAttributes
 
         imAttr.SetColorKey( _
                ThIconOP.Icon.GetPixel(0, 0), ThIconOP.Icon.GetPixel(0, 0))
 
-        ObjegLr.DrawImage(ThIconOP.Icon, New Rectangle(Point.X + 6 - 7 + ThIconOP.X_move, Point.Y + 97 + 7 + ThIconOP.Y_move, 20, 16), 0, 0, 20, 16, GraphicsUnit.Pixel, imAttr)
+        g.DrawImage(ThIconOP.Icon, New Rectangle(Point.X + 6 - 7 + ThIconOP.X_move, Point.Y + 97 + 7 + ThIconOP.Y_move, 20, 16), 0, 0, 20, 16, GraphicsUnit.Pixel, imAttr)
 
-        ObjegLr.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 104)
+        g.DrawString(Today.Day, fontM, WhiteBrush, Point.X + 6, Point.Y + 104)
 
-        ObjegLr.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 105)
+        g.DrawString(Today.Day, fontM, DayBrush, Point.X + 5, Point.Y + 105)
 
         '*******
 
@@ -198,15 +198,15 @@ Public Class FrmLegend
 
         ' Labels start at Point.Y + 5 and step by 25, matching the day numbers of the five symbol
         ' rows.
-        ObjegLr.DrawString(" - Menstruation period", fontM, BlackBrush, Point.X + 25, Point.Y + 5)
+        g.DrawString(" - Menstruation period", fontM, BlackBrush, Point.X + 25, Point.Y + 5)
 
-        ObjegLr.DrawString(" - Risky days (high chance of fertility)", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25)
+        g.DrawString(" - Risky days (high chance of fertility)", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25)
 
-        ObjegLr.DrawString(" - Today", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25 + 25)
+        g.DrawString(" - Today", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25 + 25)
 
-        ObjegLr.DrawString(" - Menstruation forecast", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25 + 25 + 25)
+        g.DrawString(" - Menstruation forecast", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25 + 25 + 25)
 
-        ObjegLr.DrawString(" - Risky days forecast", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25 + 25 + 25 + 25)
+        g.DrawString(" - Risky days forecast", fontM, BlackBrush, Point.X + 25, Point.Y + 5 + 25 + 25 + 25 + 25)
 
     End Sub
 

@@ -63,7 +63,7 @@ Module General
     Public Sub NormalizeNotes(ByVal fileName As String)
         If Not File.Exists(fileName) Then Exit Sub
 
-        Dim sArray(-1) As String, i As Integer, dummy As String
+        Dim sArray(-1) As String, i As Integer, dateText As String
         Dim ArchiveFormatted As StreamReader = File.OpenText(fileName)
         If ArchiveFormatted.ReadLine = FormatAttribute Then
             ArchiveFormatted.Close()
@@ -87,8 +87,8 @@ Module General
                 Dim Archive As StreamWriter = File.CreateText(fileName)
                 Archive.WriteLine(FormatAttribute)
                 i = 0
-                For Each dummy In sArray
-                    Archive.WriteLine(dummy & SeparatorCode & d(i))
+                For Each dateText In sArray
+                    Archive.WriteLine(dateText & SeparatorCode & d(i))
                     i += 1
                 Next
                 Archive.Close()
@@ -99,7 +99,7 @@ Module General
     End Sub
 
     Public Sub NormalizeDates(ByVal fileName As String)
-        Dim sArray(-1) As String, i As Integer, dummy As String
+        Dim sArray(-1) As String, i As Integer, dateText As String
         Dim ArchiveFormatted As StreamReader = File.OpenText(fileName)
         If ArchiveFormatted.ReadLine = FormatAttribute Then
             ArchiveFormatted.Close()
@@ -118,8 +118,8 @@ Module General
             If Not sArray Is Nothing Then
                 Dim Archive As StreamWriter = File.CreateText(fileName)
                 Archive.WriteLine(FormatAttribute)
-                For Each dummy In sArray
-                    Archive.WriteLine(dummy)
+                For Each dateText In sArray
+                    Archive.WriteLine(dateText)
                 Next
                 Archive.Close()
             Else
@@ -161,43 +161,43 @@ Module General
         End Structure
 
         Public Sub OpenTextNote(ByVal wDate As Date)
-            Dim MyFront As New FrmNote
+            Dim noteForm As New FrmNote
             Dim SeparatorCode As String = "-&nbsp-"
             Dim i As Integer
             iDate = wDate
-            With MyFront
+            With noteForm
                 .Location = New System.Drawing.Point(60, 50)
             End With
             If File.Exists(Application.StartupPath + "\notes.txt") Then
-                Dim NotesArray(0) As Notes, Reading As StreamReader, dummy As String
+                Dim noteList(0) As Notes, Reading As StreamReader, row As String
                 Reading = File.OpenText(Application.StartupPath + "\notes.txt")
                 Reading.ReadLine()
                 Do While Reading.Peek <> -1
-                    dummy = Reading.ReadLine
-                    ReDim Preserve NotesArray(i)
-                    NotesArray(i).wDate = Converter.DateConverter.DBtoLocale(Left(dummy, InStr(dummy, SeparatorCode) - 1))
-                    NotesArray(i).wNote = Right(dummy, Len(dummy) - InStr(dummy, SeparatorCode) - 6)
+                    row = Reading.ReadLine
+                    ReDim Preserve noteList(i)
+                    noteList(i).wDate = Converter.DateConverter.DBtoLocale(Left(row, InStr(row, SeparatorCode) - 1))
+                    noteList(i).wNote = Right(row, Len(row) - InStr(row, SeparatorCode) - 6)
                     i += 1
                 Loop
                 Reading.Close()
-                For i = 0 To UBound(NotesArray)
-                    If NotesArray(i).wDate = wDate Then
-                        MyFront.NoteTxt.Text = NotesArray(i).wNote
+                For i = 0 To UBound(noteList)
+                    If noteList(i).wDate = wDate Then
+                        noteForm.NoteTxt.Text = noteList(i).wNote
                         Exit For
                     End If
                 Next
             End If
-            MyFront.LblDate.Text = wDate.ToShortDateString
-            MyFront.ShowDialog()
-            iText = MyFront.NoteTxt.Text
-            MyFront.Dispose()
+            noteForm.LblDate.Text = wDate.ToShortDateString
+            noteForm.ShowDialog()
+            iText = noteForm.NoteTxt.Text
+            noteForm.Dispose()
         End Sub
 
         Public Sub WriteTextNote(ByVal wText As String, ByVal wDate As Date)
             Dim SeparatorCode As String = "-&nbsp-"
             Dim noteslines As StreamWriter, row As String
             Dim i As Integer, noteModified As Boolean
-            Dim Arry() As Notes
+            Dim noteList() As Notes
             Dim wProcess As Boolean = True
             If wText = "<Type here your note>" Then
                 Exit Sub
@@ -207,7 +207,7 @@ Module General
             If File.Exists(Application.StartupPath + "\notes.txt") Then
                 wProcess = False
                 Dim archive As StreamReader = File.OpenText(Application.StartupPath + "\notes.txt")
-                ReDim Arry(0)
+                ReDim noteList(0)
                 If archive.Peek <> -1 Then
                     archive.ReadLine()
                 Else : wProcess = True : GoTo terminare ' An empty file still needs its header.
@@ -215,15 +215,15 @@ Module General
 
                 Do While archive.Peek <> -1
                     row = archive.ReadLine
-                    ReDim Preserve Arry(i)
-                    Arry(i).wDate = Converter.DateConverter.DBtoLocale(Left(row, InStr(row, SeparatorCode) - 1))
-                    Arry(i).wNote = Right(row, Len(row) - InStr(row, SeparatorCode) - 6)
+                    ReDim Preserve noteList(i)
+                    noteList(i).wDate = Converter.DateConverter.DBtoLocale(Left(row, InStr(row, SeparatorCode) - 1))
+                    noteList(i).wNote = Right(row, Len(row) - InStr(row, SeparatorCode) - 6)
                     i += 1
                 Loop
 terminare:      archive.Close()
-                For i = 0 To UBound(Arry)
-                    If Arry(i).wDate = wDate Then
-                        Arry(i).wNote = wText
+                For i = 0 To UBound(noteList)
+                    If noteList(i).wDate = wDate Then
+                        noteList(i).wNote = wText
                         noteModified = True
                         Exit For
                     End If
@@ -240,9 +240,9 @@ terminare:      archive.Close()
                 File.Delete(Application.StartupPath + "\notes.txt")
                 noteslines = File.AppendText(Application.StartupPath + "\notes.txt")
                 noteslines.WriteLine(General.FormatAttribute)
-                For i = 0 To UBound(Arry)
-                    If Arry(i).wNote <> "" Then
-                        row = Converter.DateConverter.LocaleToDB(Arry(i).wDate) & SeparatorCode & Arry(i).wNote
+                For i = 0 To UBound(noteList)
+                    If noteList(i).wNote <> "" Then
+                        row = Converter.DateConverter.LocaleToDB(noteList(i).wDate) & SeparatorCode & noteList(i).wNote
                         noteslines.WriteLine(row)
                     End If
                 Next

@@ -10,8 +10,8 @@ Public Class RegistrySync
         wFile = SyncFilePath
     End Sub
 
-    Public Sub AddItem(ByVal KeyPath As RegKey)
-        Items.Add(KeyPath)
+    Public Sub AddItem(ByVal RegistryItem As RegKey)
+        Items.Add(RegistryItem)
     End Sub
 
     Public Sub SaveToFile()
@@ -34,16 +34,16 @@ Public Class RegistrySync
 
     Public Sub SaveToRegistry()
         If File.Exists(wFile) Then
-            Dim RegKey As String, ValueName As String, Value As String, MyRecord As String
+            Dim KeyPath As String, ValueName As String, Value As String, MyRecord As String
             Dim txt As StreamReader = File.OpenText(wFile)
             While txt.Peek <> -1
                 MyRecord = txt.ReadLine()
-                RegKey = MyRecord.Substring(0, InStr(MyRecord, ";") - 1)
+                KeyPath = MyRecord.Substring(0, InStr(MyRecord, ";") - 1)
                 ValueName = MyRecord.Substring(InStr(MyRecord, ";"))
                 ValueName = ValueName.Substring(0, InStr(ValueName, ":") - 1)
                 Value = MyRecord.Substring(InStr(MyRecord, ":"))
                 Try
-                    MainKey = Registry.LocalMachine.CreateSubKey(RegKey)
+                    MainKey = Registry.LocalMachine.CreateSubKey(KeyPath)
                     MainKey.SetValue(ValueName, Value)
                     MainKey.Close()
                 Catch exc As Exception
