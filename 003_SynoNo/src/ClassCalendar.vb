@@ -302,7 +302,7 @@ Public Class ClassCalendar
         Loop Until wCount > 41
     End Sub
     Private Sub ReadingDS()
-        Dim wMyScope As Integer
+        Dim GapSum As Integer
         Dim wReg As OpenNETCF.Win32.RegistryKey
         Dim wStream As System.IO.StreamReader
         If File.Exists(MyPath + "\Data.txt") Then
@@ -321,7 +321,7 @@ Public Class ClassCalendar
                     ' Gaps are summed in file order, before sorting. For starts 1 Jan, 29 Jan and
                     ' 26 Feb the gaps are 28 + 28 = 56, and with n = 3 the average below is 56 / 2
                     ' = 28.
-                    wMyScope += DateDiff(DateInterval.Day, MyLoadDate(n - 1), MyLoadDate(n), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                    GapSum += DateDiff(DateInterval.Day, MyLoadDate(n - 1), MyLoadDate(n), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                 End If
                 n += 1
             End While
@@ -337,7 +337,7 @@ Public Class ClassCalendar
         ' Fewer than two records give no gap to average, so the saved AC.txt value is used, or 28
         ' when that file is absent.
         If n > 1 Then
-            AverageCycle = wMyScope / (n - 1)
+            AverageCycle = GapSum / (n - 1)
         ElseIf File.Exists(MyPath + "\AC.txt") Then
             wStream = File.OpenText(MyPath + "\AC.txt")
             AverageCycle = CInt(wStream.ReadLine)

@@ -94,31 +94,31 @@ Public Class FrmCalendar
         If File.Exists(MyPath & "\Data.txt") = False Then
             Return True
         End If
-        Dim sss As String
+        Dim regValue As String
         Dim MinCycle As Integer = 0
         Dim MaxCycle As Integer = 0
-        sss = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "MinCycle")
+        regValue = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "MinCycle")
 
-        MinCycle = CInt(sss)
-        sss = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "MaxCycle")
+        MinCycle = CInt(regValue)
+        regValue = RegistryModule.QueryValue(HKEY_LOCAL_MACHINE, "SOFTWARE\EVRAFEN\QUARAREN", "MaxCycle")
 
-        MaxCycle = CInt(sss)
+        MaxCycle = CInt(regValue)
         ' A stored value of 0 falls back to the default range of 22 to 37 days.
         If MinCycle = 0 Then MinCycle = 22
         If MaxCycle = 0 Then MaxCycle = 37
         Dim mDates() As Date
-        Dim wIncount As IO.StreamReader
-        Dim mRR As Boolean
-        wIncount = IO.File.OpenText(MyPath & "\Data.txt")
+        Dim reader As IO.StreamReader
+        Dim canAdd As Boolean
+        reader = IO.File.OpenText(MyPath & "\Data.txt")
         ' The first line is the format header written by WriteCycles, so every reader skips it
         ' before reading dates.
-        wIncount.ReadLine()
-        While (wIncount.Peek() <> -1)
+        reader.ReadLine()
+        While (reader.Peek() <> -1)
             ReDim Preserve mDates(wCountData)
-            mDates(wCountData) = DateConverter.DateConverter.DBtoLocale(wIncount.ReadLine)
+            mDates(wCountData) = DateConverter.DateConverter.DBtoLocale(reader.ReadLine)
             wCountData = wCountData + 1
         End While
-        wIncount.Close()
+        reader.Close()
         ' A file that holds only its header has no start yet, as with no file.
         If wCountData = 0 Then Return True
         ' The range checks below rely on mDates(0) being the earliest and the last element being
@@ -126,12 +126,12 @@ Public Class FrmCalendar
         Array.Sort(mDates)
         'Простой случай -- date of interest -- первая.
         If Cl.SelectedItem.wDate <= mDates(0).AddDays(-MinCycle) And Cl.SelectedItem.wDate >= mDates(0).AddDays(-MaxCycle) Then
-            mRR = True
+            canAdd = True
             'Найдем случай, когда date of interest - последняя
         ElseIf Cl.SelectedItem.wDate >= mDates(UBound(mDates)).AddDays(MinCycle) And Cl.SelectedItem.wDate <= mDates(UBound(mDates)).AddDays(MaxCycle) Then
-            mRR = True
+            canAdd = True
         Else
-            mRR = False
+            canAdd = False
         End If
         If UBound(mDates) >= 1 Then
             For wCountData = 1 To UBound(mDates)
@@ -139,7 +139,7 @@ Public Class FrmCalendar
                 ' to each neighbour; MaxCycle is not applied here. With 22, starts on 1 Jan and 20
                 ' Feb (50 days) admit 23 Jan to 29 Jan.
                 If DateDiff(DateInterval.Day, mDates(wCountData - 1), mDates(wCountData)) >= MinCycle * 2 And Cl.SelectedItem.wDate >= mDates(wCountData - 1).AddDays(MinCycle) And Cl.SelectedItem.wDate <= mDates(wCountData).AddDays(-MinCycle) Then
-                    mRR = True
+                    canAdd = True
                     Exit For
                 End If
 
@@ -148,12 +148,12 @@ Public Class FrmCalendar
         End If
         ' True when the date lies MinCycle to MaxCycle days before the earliest start, or after
         ' the latest. With 22/37 and a latest start of 1 March, 23 March to 7 April qualifies.
-        Return mRR
+        Return canAdd
     End Function
     '---------------------------------------------------------------------
     Private Function CheckClearPossibility() As Boolean
         Dim wCountData As Integer
-        Dim mR As Boolean
+        Dim canClear As Boolean
         ' Only a day already stored as a cycle start can be cleared; with no file there is none.
         If File.Exists(MyPath & "\Data.txt") = False Then
             Return False
@@ -161,65 +161,65 @@ Public Class FrmCalendar
 
         Dim mDates(-1) As Date
 
-        Dim wIncount As IO.StreamReader
-        wIncount = IO.File.OpenText(MyPath & "\Data.txt")
-        wIncount.ReadLine()
-        While (wIncount.Peek() <> -1)
+        Dim reader As IO.StreamReader
+        reader = IO.File.OpenText(MyPath & "\Data.txt")
+        reader.ReadLine()
+        While (reader.Peek() <> -1)
             ReDim Preserve mDates(wCountData)
-            mDates(wCountData) = DateConverter.DateConverter.DBtoLocale(wIncount.ReadLine)
+            mDates(wCountData) = DateConverter.DateConverter.DBtoLocale(reader.ReadLine)
             wCountData = wCountData + 1
         End While
-        wIncount.Close()
+        reader.Close()
         Array.Sort(mDates)
         For wCountData = 0 To UBound(mDates)
             If Cl.SelectedItem.wDate = mDates(wCountData) Then
-                mR = True
+                canClear = True
                 Exit For
             Else
-                mR = False
+                canClear = False
             End If
 
         Next
-        Return mR
+        Return canClear
     End Function
     '---------------------------------------------------------------------
     Private Sub WriteCycles(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim wCountDay As Integer = 0
         Dim mDates() As Date
 
-        Dim wIncount As IO.StreamReader
-        Dim mREs As String
-        Dim wOutcount As IO.StreamWriter
+        Dim reader As IO.StreamReader
+        Dim line As String
+        Dim writer As IO.StreamWriter
 
         ' A new file gets the header first so the skip-first-line readers stay correct.
         If File.Exists(MyPath & "\Data.txt") = False Then
-            wOutcount = IO.File.AppendText(MyPath & "\Data.txt")
-            wOutcount.WriteLine(FormatAttribute)
-            wOutcount.Close()
+            writer = IO.File.AppendText(MyPath & "\Data.txt")
+            writer.WriteLine(FormatAttribute)
+            writer.Close()
         End If
 
         ' The new date is appended, then the whole file is read back, sorted and rewritten, so the
         ' file always stays in ascending date order.
-        wOutcount = IO.File.AppendText(MyPath & "\Data.txt")
-        wOutcount.WriteLine(DateConverter.DateConverter.LocaleToDB(Cl.SelectedItem.wDate))
-        wOutcount.Close()
-        wIncount = IO.File.OpenText(MyPath & "\Data.txt")
-        wIncount.ReadLine()
-        While (wIncount.Peek() <> -1)
+        writer = IO.File.AppendText(MyPath & "\Data.txt")
+        writer.WriteLine(DateConverter.DateConverter.LocaleToDB(Cl.SelectedItem.wDate))
+        writer.Close()
+        reader = IO.File.OpenText(MyPath & "\Data.txt")
+        reader.ReadLine()
+        While (reader.Peek() <> -1)
             wCountDay = wCountDay + 1
-            mREs = wIncount.ReadLine()
+            line = reader.ReadLine()
             ReDim Preserve mDates(wCountDay - 1)
-            mDates(wCountDay - 1) = DateConverter.DateConverter.DBtoLocale(mREs)
+            mDates(wCountDay - 1) = DateConverter.DateConverter.DBtoLocale(line)
         End While
-        wIncount.Close()
+        reader.Close()
         Array.Sort(mDates)
         IO.File.Delete(MyPath + "\Data.txt")
-        wOutcount = IO.File.AppendText(MyPath & "\Data.txt")
-        wOutcount.WriteLine(FormatAttribute)
+        writer = IO.File.AppendText(MyPath & "\Data.txt")
+        writer.WriteLine(FormatAttribute)
         For wCountDay = 0 To UBound(mDates)
-            wOutcount.WriteLine(DateConverter.DateConverter.LocaleToDB(mDates(wCountDay)))
+            writer.WriteLine(DateConverter.DateConverter.LocaleToDB(mDates(wCountDay)))
         Next
-        wOutcount.Close()
+        writer.Close()
         Cl.GoToMonth(Convert.ToInt32(CmYear.Value), MonthCombo.SelectedIndex + 1)
         Cl.Refresh(CreateGraphics)
         ' Pushes the changed data out to the home folder, the reverse of CopyFilesFromHomeDir on
@@ -231,35 +231,35 @@ Public Class FrmCalendar
         Dim wCountDay As Integer = 0
         Dim MyDates() As Date
         If File.Exists(MyPath & "\Data.txt") Then
-            Dim mCount As IO.StreamReader
+            Dim reader As IO.StreamReader
             ReDim Preserve MyDates(0)
-            Dim mREes As String
-            mCount = IO.File.OpenText(MyPath & "\Data.txt")
-            mCount.ReadLine()
-            While (mCount.Peek() <> -1)
-                mREes = mCount.ReadLine()
+            Dim line As String
+            reader = IO.File.OpenText(MyPath & "\Data.txt")
+            reader.ReadLine()
+            While (reader.Peek() <> -1)
+                line = reader.ReadLine()
                 ' Every line equal to the selected date is dropped, so duplicates go as well.
-                If DateConverter.DateConverter.DBtoLocale(mREes) <> Cl.SelectedItem.wDate Then
+                If DateConverter.DateConverter.DBtoLocale(line) <> Cl.SelectedItem.wDate Then
                     ' The array always has one spare slot past the last kept date; the write loop
                     ' stops at UBound - 1 so the spare slot is never written.
                     ReDim Preserve MyDates(wCountDay + 1)
-                    MyDates(wCountDay) = DateConverter.DateConverter.DBtoLocale(mREes)
+                    MyDates(wCountDay) = DateConverter.DateConverter.DBtoLocale(line)
                     wCountDay = wCountDay + 1
                 End If
             End While
-            mCount.Close()
+            reader.Close()
             IO.File.Delete(MyPath & "\Data.txt")
             ' When no dates remain the file stays deleted, and a missing file means "no cycles" to
             ' the checks above.
             If wCountDay <> 0 Then
-                Dim wOutcount As IO.StreamWriter
-                wOutcount = IO.File.AppendText(MyPath & "\Data.txt")
-                wOutcount.WriteLine(FormatAttribute)
+                Dim writer As IO.StreamWriter
+                writer = IO.File.AppendText(MyPath & "\Data.txt")
+                writer.WriteLine(FormatAttribute)
                 For wCountDay = 0 To (UBound(MyDates) - 1)
-                    wOutcount.WriteLine(DateConverter.DateConverter.LocaleToDB(MyDates(wCountDay)))
+                    writer.WriteLine(DateConverter.DateConverter.LocaleToDB(MyDates(wCountDay)))
 
                 Next
-                wOutcount.Close()
+                writer.Close()
             End If
 
         End If

@@ -53,19 +53,19 @@ Public Class FrmInfo
         ' The chosen order is stored so the next column click can reverse it.
         CyclesSorted = OrderBY
         If IO.File.Exists(MyPath & "\Data.txt") Then
-            Dim File As IO.StreamReader = IO.File.OpenText(MyPath & "\Data.txt")
+            Dim reader As IO.StreamReader = IO.File.OpenText(MyPath & "\Data.txt")
             Dim I As Integer
-            Dim radek As Integer
+            Dim count As Integer
             Dim vCycles(-1) As Date
             Dim CyDuration As Integer
             ' The first line of the file is skipped and never read as a date.
-            File.ReadLine()
-            While File.Peek <> -1
-                ReDim Preserve vCycles(radek)
-                vCycles(radek) = DBtoLocale(File.ReadLine)
-                radek = radek + 1
+            reader.ReadLine()
+            While reader.Peek <> -1
+                ReDim Preserve vCycles(count)
+                vCycles(count) = DBtoLocale(reader.ReadLine)
+                count = count + 1
             End While
-            File.Close()
+            reader.Close()
             ' Durations are the gaps between neighbouring dates, so the dates must be in ascending
             ' order first. For example, 1 Mar followed by 29 Mar gives 28.
             Array.Sort(vCycles)
@@ -148,14 +148,14 @@ Public Class FrmInfo
             NTable.Columns.Add(DataColumns)
             DataColumns = New DataColumn("Note", Type.GetType("System.String"))
             NTable.Columns.Add(DataColumns)
-            Dim File As IO.StreamReader = IO.File.OpenText(MyPath & "\notes.txt")
+            Dim reader As IO.StreamReader = IO.File.OpenText(MyPath & "\notes.txt")
             Dim line As String
             ' The check lets an empty notes file produce an empty table.
-            If File.Peek <> -1 Then
-                File.ReadLine()
+            If reader.Peek <> -1 Then
+                reader.ReadLine()
             End If
-            While File.Peek <> -1
-                line = File.ReadLine
+            While reader.Peek <> -1
+                line = reader.ReadLine
                 Dim NRow As DataRow
                 NRow = NTable.NewRow
                 ' The date is the text before the first delimiter on the line.
@@ -167,7 +167,7 @@ Public Class FrmInfo
                 NRow("Note") = RTrim(Strings.Left(Strings.Right(line, Len(line) - InStr(line, delim) - 6), 20)) & "..."
                 NTable.Rows.Add(NRow)
             End While
-            File.Close()
+            reader.Close()
             Select Case OrderBY
                 Case OrderNotes.DateASC
                     NotesSORTorder = "Dte ASC"

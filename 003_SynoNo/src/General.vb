@@ -251,8 +251,8 @@ Module General
         Dim wStr As StreamWriter = System.IO.File.CreateText(file)
         wStr.WriteLine(FormatAttribute)
         j = 0
-        For Each note As String In Dates
-            wStr.WriteLine(note & mySeparator & wText(j))
+        For Each dateText As String In Dates
+            wStr.WriteLine(dateText & mySeparator & wText(j))
             j = j + 1
         Next
         wStr.Close()
@@ -284,8 +284,8 @@ Module General
         End If
         Dim wStr As StreamWriter = System.IO.File.CreateText(file)
         wStr.WriteLine(FormatAttribute)
-        For Each date0 As String In vDate
-            wStr.WriteLine(date0)
+        For Each dateText As String In vDate
+            wStr.WriteLine(dateText)
         Next
         wStr.Close()
     End Sub

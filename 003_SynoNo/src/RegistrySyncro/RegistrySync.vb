@@ -15,8 +15,8 @@ Public Class RegistrySync
     wFile = SyncFilePath
   End Sub
 
-  Public Sub AddItem(ByVal KeyPath As RegKey)
-    Items.Add(KeyPath)
+  Public Sub AddItem(ByVal RegistryItem As RegKey)
+    Items.Add(RegistryItem)
   End Sub
 
   Public Sub SaveToFile()
@@ -24,51 +24,51 @@ Public Class RegistrySync
     If System.IO.File.Exists(wFile) = True Then
       System.IO.File.Delete(wFile)
     End If
-    Dim dspFile As StreamWriter = File.AppendText(wFile)
+    Dim txt As StreamWriter = File.AppendText(wFile)
 
     For i As Integer = 0 To Items.Count - 1
       Item = CType(Items(i), RegKey)
       Try
 
         MainKey = OpenNETCF.Win32.Registry.LocalMachine.OpenSubKey(Item.Key, False)
-        dspFile.WriteLine((Item.Key & ";" & Item.ValueName & ":") + MainKey.GetValue(Item.ValueName))
+        txt.WriteLine((Item.Key & ";" & Item.ValueName & ":") + MainKey.GetValue(Item.ValueName))
         MainKey.Dispose()
       Catch ex As Exception
 
       End Try
 
     Next
-    dspFile.Close()
+    txt.Close()
   End Sub
 
   Public Sub SaveToRegistry()
-    Dim OpenDspFile As StreamReader
-    Dim NoviuStroq As String
-    Dim Kluch As String
-    Dim Ime As String
-    Dim Syrinqva As String
+    Dim txt As StreamReader
+    Dim MyRecord As String
+    Dim KeyPath As String
+    Dim ValueName As String
+    Dim Value As String
     If File.Exists(wFile) = True Then
-      OpenDspFile = File.OpenText(wFile)
+      txt = File.OpenText(wFile)
     Else
       Exit Sub
     End If
 
-    Do While (OpenDspFile.Peek <> -1)
-      NoviuStroq = OpenDspFile.ReadLine
-      Kluch = NoviuStroq.Substring(0, InStr(NoviuStroq, ";") - 1)
-      Ime = NoviuStroq.Substring(InStr(NoviuStroq, ";"))
+    Do While (txt.Peek <> -1)
+      MyRecord = txt.ReadLine
+      KeyPath = MyRecord.Substring(0, InStr(MyRecord, ";") - 1)
+      ValueName = MyRecord.Substring(InStr(MyRecord, ";"))
 
-      Ime = Ime.Substring(0, InStr(Ime, ":") - 1)
-      Syrinqva = NoviuStroq.Substring(InStr(NoviuStroq, ":"))
+      ValueName = ValueName.Substring(0, InStr(ValueName, ":") - 1)
+      Value = MyRecord.Substring(InStr(MyRecord, ":"))
       Try
-        MainKey = OpenNETCF.Win32.Registry.LocalMachine.CreateSubKey(Kluch)
-        MainKey.SetValue(Ime, Syrinqva)
+        MainKey = OpenNETCF.Win32.Registry.LocalMachine.CreateSubKey(KeyPath)
+        MainKey.SetValue(ValueName, Value)
         MainKey.Dispose()
       Catch ex As Exception
 
       End Try
     Loop
-    OpenDspFile.Close()
+    txt.Close()
 
   End Sub
 End Class
