@@ -44,7 +44,7 @@ Public Class FrmOptions
 
    Private Sub FrmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
       Dim i As Integer = 0
-      AvarageReading()
+      AverageReading()
       NumAverage.Text = AvCycle
       ' The minimum list runs 18 to 28 and the maximum 28 to 45, so 28 can be chosen in both.
       For i = 18 To 28
@@ -66,7 +66,7 @@ Public Class FrmOptions
    End Sub
 
 
-   Private Sub AvarageReading()
+   Private Sub AverageReading()
       If System.IO.File.Exists(System.Windows.Forms.Application.StartupPath + "\AC.txt") = True Then
          Dim objReader As System.IO.StreamReader = System.IO.File.OpenText(System.Windows.Forms.Application.StartupPath + "\AC.txt")
          ' Only the first line is read, and a missing file gives 28.
@@ -144,7 +144,7 @@ Public Class FrmOptions
          ' form open.
          myDataIsSaved = True
 
-         ' Deleting first leaves the file holding just one line, which AvarageReading reads back
+         ' Deleting first leaves the file holding just one line, which AverageReading reads back
          ' with CInt.
          If System.IO.File.Exists(System.Windows.Forms.Application.StartupPath + "\AC.txt") = True Then System.IO.File.Delete(System.Windows.Forms.Application.StartupPath + "\AC.txt")
          Dim objWriter As System.IO.StreamWriter = System.IO.File.AppendText(System.Windows.Forms.Application.StartupPath + "\AC.txt")
@@ -243,7 +243,7 @@ Public Class FrmOptions
       MessageBoxButtons.YesNo, _
       MessageBoxIcon.Question, _
       MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
-         ' The same defaults as MinMaxReading and AvarageReading. Only the controls change, and
+         ' The same defaults as MinMaxReading and AverageReading. Only the controls change, and
          ' nothing is saved until the form closes.
          CmbMin.SelectedItem = 22
          CmbMax.SelectedItem = 35

@@ -45,7 +45,7 @@ Public Class FrmOptions
         Dim CycleFrom As Integer = 0
 
         'Av Cycle
-        Call AvarageReading()
+        Call AverageReading()
         NumAverage.Text = AvCycle
 
         'MIN Cycle
@@ -79,7 +79,7 @@ Public Class FrmOptions
         Call CheckForAbnormalIntervals()
     End Sub
 
-    Private Sub AvarageReading()
+    Private Sub AverageReading()
         If File.Exists(MyPath & "\AC.txt") Then
             Dim objReader As StreamReader = File.OpenText(MyPath & "\AC.txt")
             ' A missing file falls back to 28. The number is stored back into the String field.
@@ -173,7 +173,7 @@ Public Class FrmOptions
                 'NEW Average to text file
                 If File.Exists(MyPath & "\AC.txt") Then
                     ' The file is deleted before AppendText so that it holds a single line.
-                    ' AvarageReading reads only the first line.
+                    ' AverageReading reads only the first line.
                     File.Delete(MyPath & "\AC.txt")
                 End If
                 Dim Stream As StreamWriter = File.AppendText(MyPath & "\AC.txt")
