@@ -199,15 +199,15 @@ Partial Public Class FrmInfo
             If reader.Peek <> -1 Then reader.ReadLine()  ' legge la prima riga che contiene il nome delle colonne
 
             While reader.Peek <> -1
-                Dim Tmp As String
-                Tmp = reader.ReadLine
+                Dim line As String
+                line = reader.ReadLine
 
                 nrow = dt.NewRow
-                nrow("Dte") = DBtoLocale(Strings.Left(Tmp, InStr(Tmp, Separator, CompareMethod.Binary) - 1))
+                nrow("Dte") = DBtoLocale(Strings.Left(line, InStr(line, Separator, CompareMethod.Binary) - 1))
                 ' Text after the separator becomes a 20-character preview with trailing spaces
                 ' trimmed and "..." added. With a 10-character date, the 7-character separator
                 ' starts at 11, so Len - 11 - 6 keeps everything from position 18 on.
-                nrow("Note") = RTrim(Strings.Left(Strings.Right(Tmp, Len(Tmp) - InStr(Tmp, Separator, CompareMethod.Binary) - 6), 20)) & "..."
+                nrow("Note") = RTrim(Strings.Left(Strings.Right(line, Len(line) - InStr(line, Separator, CompareMethod.Binary) - 6), 20)) & "..."
                 dt.Rows.Add(nrow)
             End While
             reader.Close()
