@@ -116,7 +116,6 @@ Public Class FrmCalendar
     End Function
 
     Private Function CheckClearPossibility() As Boolean
-
         ' Without a data file there is nothing to clear.
         If Not File.Exists(Application.StartupPath + "\Data.txt") Then Return False
 
@@ -270,7 +269,6 @@ Public Class FrmCalendar
     End Sub
 
     Private Sub MenuItemHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemHelp.Click
-
         ' Mono's shell execute hands no document to an opener, so the desktop's opener is started.
         System.Diagnostics.Process.Start("xdg-open", """" & IO.Path.Combine(Application.StartupPath, "quararen.chm") & """")
     End Sub
@@ -553,7 +551,6 @@ Public Class FrmCalendar
     End Sub
 
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
-
         System.Diagnostics.Process.Start(Application.StartupPath + "\gbfsync.exe")
     End Sub
 End Class

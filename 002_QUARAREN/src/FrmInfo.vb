@@ -50,7 +50,6 @@ Partial Public Class FrmInfo
     Private CyclesSorted As OrderCycles
 
     Private Sub Populate_LVcyc(ByVal OrderBY As OrderCycles)
-
         Dim DataArr(-1) As DateTime
         Dim Duration As Integer
         Dim Cycle As DateTime
@@ -175,7 +174,6 @@ Partial Public Class FrmInfo
     Private NotesSorted As OrderNotes
 
     Private Sub Populate_LVnotes(ByVal OrderBy As OrderNotes)
-
         Dim Separator As String = "-&nbsp-"
 
         NotesSorted = OrderBy
